@@ -3,8 +3,8 @@ Imports System.Collections.Generic
 Imports Microsoft.VisualBasic
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
-Imports WELRITOReadCavityData960.Extensions.classes
-Imports WelritoLocalization
+Imports VESTReadCavityData960.Extensions.classes
+Imports VestLocalization
 Partial Public Class frmAssemblyInterface
     Inherits System.Windows.Forms.Form
 
@@ -138,7 +138,7 @@ Partial Public Class frmAssemblyInterface
 
                 'UPGRADE_NOTE: Object DBUtility may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
                 Try
-                    DBUtility = New WELRITODatabaseutility960.PlugLibrary(oLayoutVariables.LibraryPath, strPartUnit)
+                    DBUtility = New VESTDatabaseutility960.PlugLibrary(oLayoutVariables.LibraryPath, strPartUnit)
                 Catch ex As Exception
                     MsgBox(resManager.GetString("InvalidLibraryPath") & vbCrLf & resManager.GetString("SpecifyTheCorrectLibraryPath"), vbExclamation, "MDTools 960")
                 End Try

@@ -257,7 +257,7 @@ Partial Public Class frmAssemblyInterface
         Try
             Dim strModelDataXML As String = GetStoredManifoldDataHI(oManifoldComp.GetModelDoc2())
             If strModelDataXML <> "" Then
-                Dim objManifold As New Manifold()
+                Dim objManifold As New VESTManifold960.Manifold()
                 If objManifold.ReadFromXMLString(strModelDataXML) = False Then
                     Exit Try
                 End If
@@ -277,7 +277,7 @@ Partial Public Class frmAssemblyInterface
                 Dim valveCount As Integer = 0
                 Dim strVersionList() As String
                 For j As Integer = 1 To objManifold.NumberOfCavities
-                    Dim oCavityHI As WELRITOManifold960.Cavity = objManifold.GetCavity(CShort(j))
+                    Dim oCavityHI As VESTManifold960.Cavity = objManifold.GetCavity(CShort(j))
                     Dim bPopulateCavity As Boolean = True
                     ' Of the cavities sharing a footprint, only the one whose CavityID equals its
                     ' FootPrintID is read, so a shared footprint contributes its files once.
@@ -312,7 +312,7 @@ Partial Public Class frmAssemblyInterface
                                 ' Each accessory contributes only the first file of its
                                 ' LinkedCADFiles, recorded under the owning cavity's ComponentID
                                 ' and CavityID.
-                                Dim oAccData As WELRITOManifold960.Cavity.ModelData = colAccessories(i).ModelData
+                                Dim oAccData As VESTManifold960.Cavity.ModelData = colAccessories(i).ModelData
                                 'Find out if there are ay valve files attached to this flange
                                 Dim valveList = oAccData.LinkedCADFiles
                                 ComponentDataTableHI.Rows.Add()
@@ -335,7 +335,7 @@ Partial Public Class frmAssemblyInterface
                     Return False
                 End If
             Else
-                'Inform user that WELRITOSchematicData is missing and hence automatic assembly will not work, the user may want to data using manual
+                'Inform user that VESTSchematicData is missing and hence automatic assembly will not work, the user may want to data using manual
                 'options
                 MsgBox(resManager.GetString("HydrawSchematicDataDoesNotExist"), MsgBoxStyle.Information, "MDTools 960")
                 Return False
@@ -346,19 +346,19 @@ Partial Public Class frmAssemblyInterface
     End Function
 
     ''' <summary>
-    ''' Reads the string parameter ManifoldData from the attribute feature WELRITOSchematicData. It
+    ''' Reads the string parameter ManifoldData from the attribute feature VESTSchematicData. It
     ''' returns an empty string when the feature is absent or anything throws, and its caller treats
     ''' that as no schematic data. Its only caller passes oManifoldComp's model doc, the same
     ''' document that is read below.
     ''' </summary>
     Private Function GetStoredManifoldDataHI(ByVal oPartDoc As ModelDoc2) As String
         Try
-            If oPartDoc.FeatureByName("WELRITOSchematicData") Is Nothing Then Return String.Empty
+            If oPartDoc.FeatureByName("VESTSchematicData") Is Nothing Then Return String.Empty
 
             Dim oAttribute As Attribute                 'Variable stores the DP properties attribute
             Dim oParameter As Parameter
 
-            oAttribute = oManifoldComp.GetModelDoc2().FeatureByName("WELRITOSchematicData").GetSpecificFeature2
+            oAttribute = oManifoldComp.GetModelDoc2().FeatureByName("VESTSchematicData").GetSpecificFeature2
             'Obtain the stored on the model file
             oParameter = oAttribute.GetParameter("ManifoldData")
             Return CStr(oParameter.GetStringValue)

@@ -1,10 +1,10 @@
 Option Strict Off
 Option Explicit On
 
-Imports WELRITODatabaseutility960
+Imports VESTDatabaseutility960
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
-Imports WelritoLocalization
+Imports VestLocalization
 Imports Scripting
 
 Partial Public Class frmAssemblyInterface
@@ -297,7 +297,7 @@ Partial Public Class frmAssemblyInterface
   ''' </summary>
   Public Function GetCavList(ByRef oCavList As CavCollect, ByRef oComp As Component2, Optional ByVal OnlyXDrills As Boolean = False) As Boolean
     Dim oCavityInfo As CavityInfo
-    Dim coll1 As Collection, oCavData As WELRITOReadCavityData960.Extensions.classes.CavityData
+    Dim coll1 As Collection, oCavData As VESTReadCavityData960.Extensions.classes.CavityData
     Dim oCavity As Feature
 
     Dim iIndex As Short
@@ -334,7 +334,7 @@ Partial Public Class frmAssemblyInterface
         ' OnlyXDrills filter keeps a cavity out of oCavList.
         GUIDCavityColl = New Microsoft.VisualBasic.Collection
         For Each oCavity In coll1
-          oCavData = New WELRITOReadCavityData960.Extensions.classes.CavityData(oApp, oCavity, oModDoc, swLenUnit)
+          oCavData = New VESTReadCavityData960.Extensions.classes.CavityData(oApp, oCavity, oModDoc, swLenUnit)
           ' A cavity whose data cannot be prepared is skipped; an inactive one is skipped on the
           ' next line.
           If Not oCavData.PrepareCavityForRead Then
@@ -550,7 +550,7 @@ NextAction:
   ''' only when the text parses and its root is OrificeData, ignoring case. Any other cavity type
   ''' returns False at once and leaves the arguments untouched.
   ''' </summary>
-  Private Function GetAttachedOrificeData(ByVal oCavityData As WELRITOReadCavityData960.Extensions.classes.CavityData, ByRef IsTwoPortOrifice As Boolean, ByRef StartStepIndex As Short, ByRef PortsCount As Short, ByRef IsOrificeFromHydraw As Boolean, ByRef MergedOrificeID As String, ByRef OrificeCavityName As String) As Boolean
+  Private Function GetAttachedOrificeData(ByVal oCavityData As VESTReadCavityData960.Extensions.classes.CavityData, ByRef IsTwoPortOrifice As Boolean, ByRef StartStepIndex As Short, ByRef PortsCount As Short, ByRef IsOrificeFromHydraw As Boolean, ByRef MergedOrificeID As String, ByRef OrificeCavityName As String) As Boolean
     If Not (Trim(oCavityData.CavityType).ToLower = "CV".ToLower Or Trim(oCavityData.CavityType).ToLower = "Port".ToLower) Then
       Return False
     End If

@@ -65,6 +65,8 @@ Partial Class frmAssemblyInterface
     Private oAssDoc As SolidWorks.Interop.sldworks.AssemblyDoc
     Private swMathUtil As SolidWorks.Interop.sldworks.MathUtility
     Private oManifoldComp As SolidWorks.Interop.sldworks.Component2
+    Private oUtility As VESTReadCavityData960.Extensions.classes.Utility
+    Private oLayoutVariables As VESTReadCavityData960.Extensions.classes.LayoutVariables
     Private ComponentDataTable As DataTable
     Private ComponentDataTableHI As DataTable
     Private SelectedComponents As Collection

@@ -51,7 +51,7 @@ Partial Public Class frmAssemblyInterface
 
         ' Add any initialization after the InitializeComponent() call.
         If Not (Value Is Nothing) And Not (oDocument Is Nothing) Then
-            If oDocument.GetType = DocumentType.Assembly Then
+            If oDocument.GetType = swDocumentTypes_e.swDocASSEMBLY Then
 
                 oApp = Value
                 oAssDoc = oDocument

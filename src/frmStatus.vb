@@ -33,6 +33,8 @@ Public Class frmStatus
     ''' only during that time.
     ''' </summary>
     Dim plugLibrary As VESTDatabaseutility960.PlugLibrary
+    Dim utility As Extensions.classes.Utility
+    Dim layoutVariables As Extensions.classes.LayoutVariables
 
     ''' <summary>
     ''' Shared by all instances: SetResourceManager or the first constructor fills it, and

@@ -1,0 +1,52 @@
+''' <summary>
+''' Does the host's part for the tests: a fresh SolidWorks stand-in with a copy of the sample data (in a
+''' folder whose path has no dots), the settings pointed at that copy, and the message loop pumped while
+''' the command's forms are open.
+''' </summary>
+Public Class Host
+    Public ReadOnly App As New SldWorksClass()
+    Public ReadOnly Folder As String
+
+    Public Sub New(Optional ByVal sample As String = "Manifold")
+        Folder = Path.Combine("/tmp", "ElreZaTest" & Guid.NewGuid().ToString("N"))
+        CopyFolder(Path.Combine(DataFolder(), ""), Folder)
+        Environment.SetEnvironmentVariable("ELREZA_SETTINGS", Path.Combine(Folder, "ElreZa.ini"))
+        Me.Sample = sample
+    End Sub
+
+    Private ReadOnly Sample As String
+
+    Public Function Open(Optional ByVal file As String = "Assembly.SLDASM") As ModelDoc2
+        Dim errors As Integer, warnings As Integer
+        Return App.OpenDoc6(Path.Combine(Folder, Sample, file), 2, 0, "", errors, warnings)
+    End Function
+
+    ''' <summary>Pumps messages until no form but the stand-in's frame is visible (or the time runs out).</summary>
+    Public Sub WaitForForms(Optional ByVal seconds As Integer = 60)
+        Dim frame As Control = Control.FromHandle(New IntPtr(CInt(App.Frame.GetHWnd)))
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        Do
+            Application.DoEvents()
+            If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f IsNot frame AndAlso f.Visible) Then Exit Do
+            Threading.Thread.Sleep(10)
+        Loop While Date.Now < until
+    End Sub
+
+    Public Shared Function DataFolder() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(dir, "examples", "data"))
+            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
+        End While
+        Return Path.Combine(dir, "examples", "data")
+    End Function
+
+    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each f As String In Directory.GetFiles(source)
+            File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
+        Next
+        For Each d As String In Directory.GetDirectories(source)
+            CopyFolder(d, Path.Combine(target, Path.GetFileName(d)))
+        Next
+    End Sub
+End Class
