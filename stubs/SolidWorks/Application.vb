@@ -117,7 +117,7 @@ Namespace SolidWorks.Interop.sldworks
         Private ReadOnly Window As System.Windows.Forms.Form
 
         Friend Sub New()
-            Window = New System.Windows.Forms.Form With {.Text = "SolidWorks (stand-in)"}
+            Window = New System.Windows.Forms.Form With {.Text = "SolidWorks (stand-in)", .StartPosition = System.Windows.Forms.FormStartPosition.Manual, .Bounds = New System.Drawing.Rectangle(0, 0, 1200, 900)}
             Window.Show()
         End Sub
 
