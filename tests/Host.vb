@@ -21,13 +21,12 @@ Public Class Host
         Return App.OpenDoc6(Path.Combine(Folder, Sample, file), 2, 0, "", errors, warnings)
     End Function
 
-    ''' <summary>Pumps messages until no form but the stand-in's frame is visible (or the time runs out).</summary>
+    ''' <summary>Pumps messages until no form of ElreZa is visible (or the time runs out).</summary>
     Public Sub WaitForForms(Optional ByVal seconds As Integer = 60)
-        Dim frame As Control = Control.FromHandle(New IntPtr(CInt(App.Frame.GetHWnd)))
         Dim until As Date = Date.Now.AddSeconds(seconds)
         Do
             Application.DoEvents()
-            If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f IsNot frame AndAlso f.Visible) Then Exit Do
+            If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible AndAlso f.GetType().Assembly Is GetType(CAssemble).Assembly) Then Exit Do
             Threading.Thread.Sleep(10)
         Loop While Date.Now < until
     End Sub
