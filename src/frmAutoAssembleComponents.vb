@@ -124,12 +124,12 @@ Public Class frmAutoAssembleComponents
             Dim CavColl As CavCollect
             Dim oComponent As Component2
             CavityList = New CavCollect()
+            CADModelsTypeList = New SortedList(Of String, AssembleFileType)
             ' False asks for components at every level, not just the top level; the result is
             ' Nothing when the assembly has none.
             vPlugValveCompArr = assemblyDoc.GetComponents(False)
             If (IsNothing(vPlugValveCompArr)) Then
                 MsgBox(resManager.GetString("NoManifoldFoundInTheAssembly"), MsgBoxStyle.Information, "MDTools 960")
-                Me.Close()
                 Return False
             End If
             Dim j As Integer
@@ -210,6 +210,7 @@ Public Class frmAutoAssembleComponents
                 ' This will ignore assembly of all cavities except first cavity.
                 '------------
                 If (Not CavityList.Item(i).IsFootPrint) Or (CavityList.Item(i).CavityID = CavityList.Item(i).FootPrintID) Then
+                    strPlugValveList = Nothing : strOrificePlugList = Nothing : strOrificeDiskList = Nothing : bIsOrificeDisk = False
                     ' Every chosen cavity gets a fresh copy of the full cavity list keyed by
                     ' CompID. If two cavities share a CompID, Add throws and the outer Catch ends
                     ' the pass.
@@ -224,7 +225,7 @@ Public Class frmAutoAssembleComponents
                         oCavInfo.CompID = CavityList.Item(j).CompID
                         oCavInfo.FootPrintID = CavityList.Item(j).FootPrintID
                         oCavInfo.IsFootPrint = CavityList.Item(j).IsFootPrint
-                        oCavInfo.IsSunCavity = CavityList.Item(j).IsFootPrint
+                        oCavInfo.IsSunCavity = CavityList.Item(j).IsSunCavity
                         oCavInfo.IsXPort = CavityList.Item(j).IsXPort
                         oCavInfo.PortApplicationName = CavityList.Item(j).PortApplicationName
                         oCavInfo.Step0Angle = CavityList.Item(j).Step0Angle
@@ -302,7 +303,7 @@ Public Class frmAutoAssembleComponents
 
 
                         Try
-                            frmAssemblyInterface.AssembleComponent(manifoldComponent, CavityList.Item(i), strPlugValveList)
+                            If strPlugValveList IsNot Nothing Then frmAssemblyInterface.AssembleComponent(manifoldComponent, CavityList.Item(i), strPlugValveList)
                         Catch Ex As Exception
 
                         End Try

@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Does the host's part for the tests: a fresh SolidWorks stand-in with a copy of the sample data (in a
 ''' folder whose path has no dots), the settings pointed at that copy, and the message loop pumped while
