@@ -327,6 +327,8 @@ Partial Public Class frmAssemblyInterface
         Catch ex As Exception
 
         End Try
+        ' In automatic mode the parts come from the stored schematic, so they are assembled at once.
+        If bPopulateCADModelDatafromHyDraw Then cmdAssemble.PerformClick()
     End Sub
 
     'Check for Enter key press on form and invoke Assemble button click event.

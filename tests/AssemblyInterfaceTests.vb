@@ -1,0 +1,87 @@
+Public Class AssemblyInterfaceTests
+    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(index).Value)).ToArray()
+    End Function
+
+    Private Shared Function Open(ByVal host As Host, ByVal doc As ModelDoc2) As frmAssemblyInterface
+        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+        form.showForm()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Private Shared Sub PlacePlugs(ByVal host As Host, ByVal doc As ModelDoc2)
+        Call New CAssemble(host.App, doc, "1000").Assemble()
+        host.WaitForForms()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningListsEveryCavityWithTheStatusAndPartsPlacedBefore()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes()
+            PlacePlugs(host, doc)
+            Dim form As frmAssemblyInterface = Open(host, doc)
+            Dim cavities As DataGridView = Find(Of DataGridView)(form, "datagridCompList")
+            Assert.Equal({"C1", "F1", "O1", "P1", "X1", "X2", "X3"}, Column(cavities, 0).OrderBy(Function(s) s).ToArray())
+            Dim x1 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X1")
+            Assert.Equal("O", CType(x1.Cells(2).Value, System.Drawing.Image).Tag)
+            Dim parts As DataGridView = Find(Of DataGridView)(form, "datagridPartList")
+            Assert.Equal({"X1 XPlug10.sldprt", "X2 XPlug8.sldprt"}, parts.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToArray())
+            Assert.Equal(Path.Combine(host.Folder, "CADModels"), form.txtPartFileDirectory.Text)
+            form.cmdCancel.PerformClick()
+            host.WaitForForms()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateRemovesADeletedPartAndASecondUpdateWorks()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes(DialogResult.Yes)
+            PlacePlugs(host, doc)
+            boxes.Texts.Clear()
+            Dim form As frmAssemblyInterface = Open(host, doc)
+            Dim cavities As DataGridView = Find(Of DataGridView)(form, "datagridCompList")
+            Dim parts As DataGridView = Find(Of DataGridView)(form, "datagridPartList")
+            For Each id As String In {"X1", "X2"}
+                cavities.ClearSelection()
+                cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
+                parts.ClearSelection()
+                parts.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
+                Find(Of Button)(form, "cmdDelete").PerformClick()
+                form.cmdAssemble.PerformClick()
+                Application.DoEvents()
+                Assert.DoesNotContain(AutoAssembleTests.Placed(host, doc), Function(p) p.Contains("XPlug10"))
+            Next
+            Assert.Empty(AutoAssembleTests.Placed(host, doc))
+            Assert.Equal("Update", form.cmdAssemble.Text)
+            form.cmdCancel.PerformClick()
+            host.WaitForForms()
+            Assert.Equal("", boxes.All)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticModeAssemblesTheStoredSchematicAndCloses()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes()
+            Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+            form.showForm(True)
+            host.WaitForForms()
+            Assert.Equal("", boxes.All)
+        End Using
+        Assert.Equal({"Coil.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a04",
+                      "DirectionalValve.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a06",
+                      "OrificeDisc.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09",
+                      "OrificePlug.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09",
+                      "SolenoidValve.SLDASM -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a04",
+                      "XPlug10.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a01",
+                      "XPlug8.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a02"}, AutoAssembleTests.Placed(host, doc))
+    End Sub
+End Class
