@@ -1,0 +1,61 @@
+''' <summary>The calls a host makes on an Assembly interface it does not show.</summary>
+Public Class PublicCallsTests
+    Private Shared Function Manifold(ByVal doc As ModelDoc2) As Component2
+        Return CType(CType(doc.GetComponents(False), Object())(0), Component2)
+    End Function
+
+    Private Shared Function Cavity(ByVal form As frmAssemblyInterface, ByVal doc As ModelDoc2, ByVal compId As String) As CavityInfo
+        Dim list As New CavCollect()
+        Assert.True(form.GetCavList(list, Manifold(doc), False))
+        Return list.Item(compId)
+    End Function
+
+    <Fact>
+    Public Sub ResolveExistingMatesDeletesThePartsWhoseCavityIsGone()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes()
+            Call New CAssemble(host.App, doc, "1000").Assemble()
+            host.WaitForForms()
+        End Using
+        Dim errors As Integer, warnings As Integer
+        doc.Save3(1, errors, warnings)
+        Dim file As String = doc.GetPathName()
+        Dim xml As XDocument = XDocument.Load(file)
+        xml.Descendants("Parameter").Single(Function(p) p.@value = "5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a02").@value = "a cavity that is gone"
+        xml.Save(file)
+
+        Dim app As New SldWorksClass()
+        Dim reopened As ModelDoc2 = app.OpenDoc6(file, 2, 0, "", errors, warnings)
+        Call New frmAssemblyInterface(app, reopened, "1000").ResolveExistingMates(app, reopened, Manifold(reopened))
+        Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(reopened.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AssembleComponentPlacesValveAndCoilInASpotFaceCavity()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+        Dim library As String = Path.Combine(host.Folder, "CADModels")
+        Using boxes As New MessageBoxes()
+            Assert.True(form.AssembleComponent(Manifold(doc), Cavity(form, doc, "C1"), Path.Combine(library, "SolenoidValve.SLDASM"), Path.Combine(library, "Coil.sldprt"), ""))
+            Assert.Equal("", boxes.All)
+        End Using
+        Dim placed = CType(doc.GetComponents(False), Object()).Skip(1).Cast(Of Component2)().ToList()
+        Assert.Equal({"SolenoidValve-1", "Coil-1"}, placed.Select(Function(c) c.Name2).ToArray())
+        Assert.All(placed, Sub(c) Assert.NotNull(c.GetMates()))
+    End Sub
+
+    <Fact>
+    Public Sub AssembleOrificePlacesAnOrificeDiscInItsCavity()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+        Using boxes As New MessageBoxes()
+            Assert.True(form.AssembleOrifice(Manifold(doc), Cavity(form, doc, "O1"), Path.Combine(host.Folder, "CADModels", "OrificeDisc.sldprt"), "", "", True))
+            Assert.Equal("", boxes.All)
+        End Using
+        Assert.Equal({"OrificeDisc.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09"}, AutoAssembleTests.Placed(host, doc))
+        Assert.NotNull(CType(CType(doc.GetComponents(False), Object())(1), Component2).GetMates())
+    End Sub
+End Class
