@@ -324,6 +324,7 @@ Public Class frmStatus
             Me.Close()
         Catch ex1
             MsgBox(ex1.Message(), MsgBoxStyle.Critical, resManager.GetString("AssemblePlugs"))
+            Me.Close()
         End Try
 
 

@@ -40,3 +40,42 @@ Public Class AssemblePlugsTests
         End Using
     End Sub
 End Class
+
+Public Class AssemblePlugsBranchTests
+    Private Shared Function RunPlugs(ByVal host As Host, ByVal doc As ModelDoc2, Optional ByVal answer As DialogResult = DialogResult.OK) As String
+        Using boxes As New MessageBoxes(answer)
+            Call New CAssemble(host.App, doc, "1000").Assemble()
+            host.WaitForForms()
+            Return boxes.All
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub AnEmptyAssemblyOffersToPlaceAManifold()
+        Dim host As New Host()
+        File.WriteAllText(Path.Combine(host.Folder, "Manifold", "Empty.SLDASM"), "<Assembly/>")
+        Dim doc As ModelDoc2 = host.Open("Empty.SLDASM")
+        Assert.Contains("place a manifold", RunPlugs(host, doc, DialogResult.No))
+        Assert.Null(doc.GetComponents(False))
+    End Sub
+
+    <Fact>
+    Public Sub AManifoldWithoutXPortsIsReported()
+        Dim host As New Host()
+        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
+        Dim xml As XDocument = XDocument.Load(part)
+        xml.Descendants("Parameter").Where(Function(p) p.@name = "Free6").Remove()
+        xml.Save(part)
+        Assert.Contains("X-port", RunPlugs(host, host.Open()), StringComparison.OrdinalIgnoreCase)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvalidPlugLibraryEndsWithItsErrorAndClosesTheForm()
+        Dim host As New Host()
+        File.WriteAllText(Path.Combine(host.Folder, "ElreZa.ini"), "LibraryPath=NoSuchLibrary" & vbLf & "AssemblyLibraryPath=CADModels")
+        Dim doc As ModelDoc2 = host.Open()
+        Assert.Contains("NoSuchLibrary", RunPlugs(host, doc))
+        Assert.False(Application.OpenForms.OfType(Of frmStatus)().Any())
+        Assert.Single(CType(doc.GetComponents(False), Object()))
+    End Sub
+End Class
