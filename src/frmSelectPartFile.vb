@@ -58,8 +58,8 @@ Public Class frmSelectPartFile
     ''' </summary>
     Private Shared resManager As VestLocalization.ResManager
     ''' <summary>
-    ''' Compared, ignoring case, with the UnMergedOrifice name to limit the selected list to one
-    ''' model.
+    ''' Compared with the number of UnMergedOrifice ("3", as the grid holds it) to limit the
+    ''' selected list to one model.
     ''' </summary>
     Public SelectedCavityType As String = ""
 
@@ -206,7 +206,7 @@ Public Class frmSelectPartFile
         ' Drops the shared manager when this dialog closes; see the field note.
         resManager = Nothing
         ' Hands focus back to the owning form, so oFrm must be set before the dialog closes.
-        SetFocusA(Me.oFrm.Handle.ToInt32)
+        Me.oFrm.Focus()
 
     End Sub
 
@@ -314,8 +314,8 @@ Public Class frmSelectPartFile
     ''' <summary>
     ''' Builds the tree depth-first and keeps only folders that lead to models. RemoveFolder is
     ''' shared ByRef with the caller. A folder without subfolders is removed when it holds no part
-    ''' or assembly file. A folder with subfolders takes the flag its last subfolder left, reset to
-    ''' keep when the folder itself holds models. Example: folder A with only an empty subfolder B
+    ''' or assembly file. A folder with subfolders is kept when a subfolder was kept or when it
+    ''' holds models itself. Example: folder A with only an empty subfolder B
     ''' and no models of its own: B is removed, the flag stays True, and A is removed too.
     ''' </summary>
     Private Sub AddSubFolders(ByRef Node As TreeNode, ByRef ParentFolder As String, ByRef RemoveFolder As Boolean)
@@ -350,7 +350,7 @@ Public Class frmSelectPartFile
         Next
         ' This runs after the loop, so it reports back to the caller's flag for the folder just
         ' scanned, not for its children.
-        If CheckIfPartFilesExist(ParentFolder) = True Then
+        If CheckIfPartFilesExist(ParentFolder) = True Or Node.Nodes.Count > 0 Then
             RemoveFolder = False
         End If
     End Sub
@@ -365,16 +365,16 @@ Public Class frmSelectPartFile
         Dim FileName As String
         Try
             lstFiles.Items.Clear()
-            FileSearchPath = Path & "\*.sldprt"
+            FileSearchPath = Path & "\*"
             FileName = Dir(FileSearchPath)
             Do While FileName <> ""
-                lstFiles.Items.Add(FileName)
+                If FileName.EndsWith(".sldprt", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(FileName)
                 FileName = Dir()
             Loop
-            FileSearchPath = Path & "\*.sldasm"
+            FileSearchPath = Path & "\*"
             FileName = Dir(FileSearchPath)
             Do While FileName <> ""
-                lstFiles.Items.Add(FileName)
+                If FileName.EndsWith(".sldasm", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(FileName)
                 FileName = Dir()
             Loop
         Catch ex As Exception
@@ -449,25 +449,26 @@ Public Class frmSelectPartFile
     End Function
     ''' <summary>
     ''' Returns True as soon as one part file is found. Assemblies are looked up only when no part
-    ''' exists. Each loop body exits on its first pass, so a loop acts as a single test for a
-    ''' non-empty result.
+    ''' exists. Each loop stops at the first file with that extension, in any letter case.
     ''' </summary>
     Private Function CheckIfPartFilesExist(ByVal Path As String) As Boolean
         Dim LibFolder As String
         Dim PartFile As String
         CheckIfPartFilesExist = False
-        LibFolder = Path & "\*.sldprt"
+        LibFolder = Path & "\*"
         PartFile = Dir$(LibFolder)
         Do While PartFile <> ""
-            CheckIfPartFilesExist = True
-            Exit Do
+            CheckIfPartFilesExist = PartFile.EndsWith(".sldprt", StringComparison.OrdinalIgnoreCase)
+            If CheckIfPartFilesExist Then Exit Do
+            PartFile = Dir$()
         Loop
         If CheckIfPartFilesExist = False Then
-            LibFolder = Path & "\*.sldasm"
+            LibFolder = Path & "\*"
             PartFile = Dir$(LibFolder)
             Do While PartFile <> ""
-                CheckIfPartFilesExist = True
-                Exit Do
+                CheckIfPartFilesExist = PartFile.EndsWith(".sldasm", StringComparison.OrdinalIgnoreCase)
+                If CheckIfPartFilesExist Then Exit Do
+                PartFile = Dir$()
             Loop
         End If
     End Function
@@ -487,7 +488,7 @@ Public Class frmSelectPartFile
     Private Sub GetFilesOfSelectedTreeNodeFolder(ByVal Node As TreeNode)
         'Also Populate the Files that exists in that folder
         '--------------------------------------------------
-        If LibraryPath <> "" Then
+        If TreeViewLibraryPath <> "" Then
             ' The folder is rebuilt from the tree prefix plus the node path, matching the split
             ' made in PopulateTreeView.
             PopulateFileList(TreeViewLibraryPath & "\" & Node.FullPath)
@@ -524,7 +525,7 @@ Public Class frmSelectPartFile
                 Global_Renamed.strSelectedFile = ListFolder.FocusedItem.SubItems(1).Text
                 ' Search tab: the name is the last path segment, so "C:\Lib\Sub\a.sldprt" gives
                 ' "a.sldprt".
-                FileChunks = Global_Renamed.strSelectedFile.Split("\")
+                FileChunks = Global_Renamed.strSelectedFile.Split("\"c, "/"c)
                 FileName = FileChunks(FileChunks.Length - 1)
             End If
 
@@ -532,7 +533,7 @@ Public Class frmSelectPartFile
 
         LstCompSelectedFiles.SelectedIndices.Clear()
         'Cannot add more than 1 cad model for unmerged orifices
-        If SelectedCavityType.ToUpper = Global_Renamed.CavityTypeOrifice.UnMergedOrifice.ToString.ToUpper And LstCompSelectedFiles.Items.Count > 0 Then
+        If SelectedCavityType = CInt(Global_Renamed.CavityTypeOrifice.UnMergedOrifice).ToString And LstCompSelectedFiles.Items.Count > 0 Then
             MsgBox("YouCanntAddMoreThan1CadModelForUnmergedOrifice")
             Exit Sub
         End If
@@ -566,6 +567,7 @@ Public Class frmSelectPartFile
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
         Dim iIndex As Integer
         Dim SelectIndex As Integer
+        If LstCompSelectedFiles.FocusedItem Is Nothing Then Exit Sub ' a list filled at load has no focused item yet
         UpdateRequired = True
         ' Delete works on the focused item, which add and the move buttons always set.
         iIndex = LstCompSelectedFiles.FocusedItem.Index

@@ -91,21 +91,21 @@ Public Class frmSelectPartFileOld
 
         ' The first file list shows the library root's own parts and then its assemblies, which
         ' matches the root node selected below; subfolders are not read here.
-        strFilePath = LibraryPath & "\" & "*.sldprt"
+        strFilePath = LibraryPath & "\" & "*"
         strFileName = Dir(strFilePath, FileAttribute.Normal) ' Retrieve the first entry.
 
         Do While strFileName <> "" ' Start the loop.
-            lstFiles.Items.Add(strFileName)
+            If strFileName.EndsWith(".sldprt", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(strFileName)
 
             strFileName = Dir()
         Loop
 
 
-        strFilePath = LibraryPath & "\" & "*.sldasm"
+        strFilePath = LibraryPath & "\" & "*"
         strFileName = Dir(strFilePath, FileAttribute.Normal) ' Retrieve the first entry.
 
         Do While strFileName <> "" ' Start the loop.
-            lstFiles.Items.Add(strFileName)
+            If strFileName.EndsWith(".sldasm", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(strFileName)
 
             strFileName = Dir()
         Loop
@@ -145,7 +145,7 @@ Public Class frmSelectPartFileOld
             ' through ReDim Preserve, so Nothing afterward means no part or assembly matched.
             Dim strAntwort() As FileInfo
             For Each strCrFilename In arrFiles
-                If strCrFilename.Extension = ".SLDPRT" Or strCrFilename.Extension = ".SLDASM" Then
+                If strCrFilename.Extension.ToUpper = ".SLDPRT" Or strCrFilename.Extension.ToUpper = ".SLDASM" Then
                     ReDim Preserve strAntwort(intCount)
                     strAntwort(intCount) = strCrFilename
                     intCount = intCount + 1
@@ -276,7 +276,7 @@ Public Class frmSelectPartFileOld
                     ' ReadOnly are skipped along with their subtrees.
                     If fldr.Attributes = FileAttribute.Directory Then
                         oNewNode = oNode.Nodes.Add(pos, fldr.Name)
-                        oNewNode.Tag = LibraryPath
+                        oNewNode.Tag = oNode.Tag
                         PopulateDirectoryStructureToTreeNode(oNewNode, 1, tempLibPath)
                     End If
                 Next fldr
@@ -303,7 +303,7 @@ Public Class frmSelectPartFileOld
 
             'clean the list
 
-            strFilePath = Path & "\" & "*.sldprt"
+            strFilePath = Path & "\" & "*"
 
             'retrieve all the Part(Sldprt) files from the folder
 
@@ -312,19 +312,19 @@ Public Class frmSelectPartFileOld
             'load the files in the files list
 
             Do While strFileName <> "" ' Start the loop.
-                lstFiles.Items.Add(strFileName)
+                If strFileName.EndsWith(".sldprt", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(strFileName)
                 strFileName = Dir()
             Loop
 
             'Show Assembly(SKA)
-            strFilePath = Path & "\" & "*.sldasm"
+            strFilePath = Path & "\" & "*"
 
             strFileName = Dir(strFilePath, FileAttribute.Normal) ' Retrieve the first entry.
 
             'load the files in the files list
 
             Do While strFileName <> "" ' Start the loop.
-                lstFiles.Items.Add(strFileName)
+                If strFileName.EndsWith(".sldasm", StringComparison.OrdinalIgnoreCase) Then lstFiles.Items.Add(strFileName)
                 strFileName = Dir()
             Loop
 
