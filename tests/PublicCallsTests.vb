@@ -58,4 +58,20 @@ Public Class PublicCallsTests
         Assert.Equal({"OrificeDisc.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09"}, AutoAssembleTests.Placed(host, doc))
         Assert.NotNull(CType(CType(doc.GetComponents(False), Object())(1), Component2).GetMates())
     End Sub
+    <Fact>
+    Public Sub GetCavListReadsEachCavityOrOnlyTheXPorts()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+        Dim xPorts As New CavCollect()
+        Assert.True(form.GetCavList(xPorts, Manifold(doc), True))
+        Assert.Equal({"X1 XP10", "X2 XP8", "X3 XP12"}, Enumerable.Range(1, xPorts.Count).Select(Function(i) xPorts.Item(i).CompID & " " & xPorts.Item(i).CavityNameInLibrary).ToArray())
+        Dim all As New CavCollect()
+        Assert.True(form.GetCavList(all, Manifold(doc), False))
+        Assert.Equal(9, all.Count)
+        Assert.Equal({"CV", "90"}, {all.Item("C1").CavityType, CStr(all.Item("C1").Step0Angle)})
+        Assert.True(all.Item("P1").IsWorkPort)
+        Assert.Equal("5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a06", all.Item("F1BH1").FootPrintID)
+        Assert.Equal({"0", "2"}, {all.Item("O1").CavityTypeForOrifice, CStr(all.Item("O1").OrificeStartIndex)})
+    End Sub
 End Class
