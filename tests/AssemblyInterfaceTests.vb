@@ -1,17 +1,6 @@
 Public Class AssemblyInterfaceTests
-    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
         Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(index).Value)).ToArray()
-    End Function
-
-    Private Shared Function Open(ByVal host As Host, ByVal doc As ModelDoc2) As frmAssemblyInterface
-        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
-        form.showForm()
-        Application.DoEvents()
-        Return form
     End Function
 
     Private Shared Sub PlacePlugs(ByVal host As Host, ByVal doc As ModelDoc2)
@@ -25,12 +14,12 @@ Public Class AssemblyInterfaceTests
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
             PlacePlugs(host, doc)
-            Dim form As frmAssemblyInterface = Open(host, doc)
-            Dim cavities As DataGridView = Find(Of DataGridView)(form, "datagridCompList")
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
+            Dim cavities As DataGridView = Host.Find(Of DataGridView)(form, "datagridCompList")
             Assert.Equal({"C1", "F1", "O1", "P1", "X1", "X2", "X3"}, Column(cavities, 0).OrderBy(Function(s) s).ToArray())
             Dim x1 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X1")
             Assert.Equal("O", CType(x1.Cells(2).Value, System.Drawing.Image).Tag)
-            Dim parts As DataGridView = Find(Of DataGridView)(form, "datagridPartList")
+            Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             Assert.Equal({"X1 XPlug10.sldprt", "X2 XPlug8.sldprt"}, parts.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToArray())
             Assert.Equal(Path.Combine(host.Folder, "CADModels"), form.txtPartFileDirectory.Text)
             form.cmdCancel.PerformClick()
@@ -45,15 +34,15 @@ Public Class AssemblyInterfaceTests
         Using boxes As New MessageBoxes(DialogResult.Yes)
             PlacePlugs(host, doc)
             boxes.Texts.Clear()
-            Dim form As frmAssemblyInterface = Open(host, doc)
-            Dim cavities As DataGridView = Find(Of DataGridView)(form, "datagridCompList")
-            Dim parts As DataGridView = Find(Of DataGridView)(form, "datagridPartList")
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
+            Dim cavities As DataGridView = Host.Find(Of DataGridView)(form, "datagridCompList")
+            Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             For Each id As String In {"X1", "X2"}
                 cavities.ClearSelection()
                 cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
                 parts.ClearSelection()
                 parts.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
-                Find(Of Button)(form, "cmdDelete").PerformClick()
+                Host.Find(Of Button)(form, "cmdDelete").PerformClick()
                 form.cmdAssemble.PerformClick()
                 Application.DoEvents()
                 Assert.DoesNotContain(AutoAssembleTests.Placed(host, doc), Function(p) p.Contains("XPlug10"))

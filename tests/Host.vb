@@ -33,6 +33,18 @@ Public Class Host
         Loop While Date.Now < until
     End Sub
 
+    ''' <summary>Opens the Assembly interface over the assembly as the host does.</summary>
+    Public Function OpenInterface(ByVal doc As ModelDoc2) As frmAssemblyInterface
+        Dim form As New frmAssemblyInterface(App, doc, "1000")
+        form.showForm()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Public Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True).Single(), T)
+    End Function
+
     Public Shared Function DataFolder() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         While Not Directory.Exists(Path.Combine(dir, "examples", "data"))

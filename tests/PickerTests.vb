@@ -19,16 +19,12 @@ Public Class PickerTests
         Next
     End Sub
 
-    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     Private Shared Function Folders(ByVal nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(Folders(n.Nodes)))
     End Function
 
     Private Shared Function Folder(ByVal form As Form, ByVal fullPath As String) As TreeNode
-        Return Folders(Find(Of TreeView)(form, "TreeView1").Nodes).Single(Function(n) n.FullPath = fullPath)
+        Return Folders(Host.Find(Of TreeView)(form, "TreeView1").Nodes).Single(Function(n) n.FullPath = fullPath)
     End Function
 
     ''' <summary>What went wrong while a dialog was driven; thrown again once the dialog has closed.</summary>
@@ -53,23 +49,16 @@ Public Class PickerTests
         poll.Start()
     End Sub
 
-    Private Shared Function OpenInterface(ByVal host As Host, ByVal doc As ModelDoc2) As frmAssemblyInterface
-        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
-        form.showForm()
-        Application.DoEvents()
-        Return form
-    End Function
-
     ''' <summary>Selects the component's row of the Assembly interface, clicks "Select CAD Model" and lets drive work the picker.</summary>
     Private Shared Sub SelectCADModel(ByVal form As frmAssemblyInterface, ByVal componentID As String, ByVal drive As Action(Of frmSelectPartFile))
-        Find(Of DataGridView)(form, "datagridCompList").ClearSelection()
+        Host.Find(Of DataGridView)(form, "datagridCompList").ClearSelection()
         Row(form, componentID).Selected = True
         Dim picker As frmSelectPartFile = Nothing
         WhenShown(Of frmSelectPartFile)(Sub(dialog)
                                             picker = dialog
                                             drive(dialog)
                                         End Sub)
-        Find(Of Button)(form, "cmdSelectPart").PerformClick()
+        Host.Find(Of Button)(form, "cmdSelectPart").PerformClick()
         If DriveError IsNot Nothing Then Throw DriveError
         ' The caller drops the closed dialog without disposing it; Mono's finalizer of such a form fails.
         picker.Dispose()
@@ -90,24 +79,24 @@ Public Class PickerTests
 
     ''' <summary>A click on a folder of the old picker, which reads a folder's files on NodeMouseClick only.</summary>
     Private Shared Sub ClickFolder(ByVal dialog As frmSelectPartFileOld, ByVal fullPath As String)
-        Dim tree As TreeView = Find(Of TreeView)(dialog, "TreeView1")
+        Dim tree As TreeView = Host.Find(Of TreeView)(dialog, "TreeView1")
         tree.SelectedNode = Folder(dialog, fullPath)
         GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
             .Invoke(tree, {New TreeNodeMouseClickEventArgs(tree.SelectedNode, MouseButtons.Left, 1, 0, 0)})
     End Sub
 
     Private Shared Sub PickFile(ByVal dialog As Form, ByVal fileName As String)
-        Find(Of ListBox)(dialog, "lstFiles").SelectedItem = fileName
+        Host.Find(Of ListBox)(dialog, "lstFiles").SelectedItem = fileName
     End Sub
 
     ''' <summary>"ComponentID | PartFile | PartFilePath" of each row the part grid shows.</summary>
     Private Shared Function PartRows(ByVal form As Form) As String()
-        Return Find(Of DataGridView)(form, "datagridPartList").Rows.Cast(Of DataGridViewRow)() _
+        Return Host.Find(Of DataGridView)(form, "datagridPartList").Rows.Cast(Of DataGridViewRow)() _
             .Select(Function(r) String.Join(" | ", r.Cells(0).Value, r.Cells(1).Value, r.Cells(2).Value)).ToArray()
     End Function
 
     Private Shared Function Row(ByVal form As Form, ByVal componentID As String) As DataGridViewRow
-        Return Find(Of DataGridView)(form, "datagridCompList").Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = componentID)
+        Return Host.Find(Of DataGridView)(form, "datagridCompList").Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = componentID)
     End Function
 
     <Fact>
@@ -116,13 +105,13 @@ Public Class PickerTests
         AddSeals(host)
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, Kits)
+                    Host.Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, Kits)
                     PickFile(dialog, "SealKit.SLDASM")
-                    Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Dim file As String = Path.Combine(host.Folder, "CADModels", "Seals", "Inch", "Kits", "SealKit.SLDASM").Replace("/", "\")
             Assert.Equal({"C1 | SealKit.SLDASM | " & file}, PartRows(form))
@@ -140,10 +129,10 @@ Public Class PickerTests
         Dim rootFiles As String() = Nothing
         Dim file As String = OldPicker(Path.Combine(host.Folder, "CADModels"),
             Sub(dialog)
-                rootFiles = Find(Of ListBox)(dialog, "lstFiles").Items.Cast(Of String)().ToArray()
+                rootFiles = Host.Find(Of ListBox)(dialog, "lstFiles").Items.Cast(Of String)().ToArray()
                 ClickFolder(dialog, Kits)
                 PickFile(dialog, "SealKit.SLDASM")
-                Find(Of Button)(dialog, "cmdOK").PerformClick()
+                Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
             End Sub)
         Assert.Contains("SolenoidValve.SLDASM", rootFiles)
         Assert.Equal(Path.Combine(host.Folder, "CADModels", "Seals", "Inch", "Kits", "SealKit.SLDASM").Replace("/", "\"), file)
@@ -156,11 +145,11 @@ Public Class PickerTests
         Dim doc As ModelDoc2 = host.Open()
         Dim tree As String() = Nothing
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    tree = Folders(Find(Of TreeView)(dialog, "TreeView1").Nodes).Select(Function(n) n.FullPath).Where(Function(p) p.Contains("Seals") Or p.Contains("Documents")).OrderBy(Function(p) p).ToArray()
-                    Find(Of Button)(dialog, "cmdCancel").PerformClick()
+                    tree = Folders(Host.Find(Of TreeView)(dialog, "TreeView1").Nodes).Select(Function(n) n.FullPath).Where(Function(p) p.Contains("Seals") Or p.Contains("Documents")).OrderBy(Function(p) p).ToArray()
+                    Host.Find(Of Button)(dialog, "cmdCancel").PerformClick()
                 End Sub)
             Assert.Equal({"CADModels\Seals", "CADModels\Seals\Inch", Kits, "CADModels\Seals\Metric", "CADModels\Seals\Metric\Spare"}, tree)
             Assert.Empty(PartRows(form))
@@ -179,14 +168,14 @@ Public Class PickerTests
         xml.Save(part)
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "P1",
                 Sub(dialog)
                     For Each file As String In {"OrificePlug.sldprt", "CheckValve.sldprt"}
                         PickFile(dialog, file)
-                        Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                        Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
                     Next
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Assert.Equal("3", Row(form, "P1").Cells(5).Value.ToString())
             Assert.Equal({"OrificePlug.sldprt"}, PartRows(form).Select(Function(r) r.Split("|"c)(1).Trim()).ToArray())
@@ -201,17 +190,17 @@ Public Class PickerTests
         Dim host As New Host()
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    Find(Of TabControl)(dialog, "SSTab1").SelectedIndex = 1
-                    Find(Of TextBox)(dialog, "TextPartFile").Text = "Tube"
-                    Find(Of Button)(dialog, "CmdSearchPart").PerformClick()
-                    Dim found As ListViewItem = Find(Of ListView)(dialog, "ListFolder").Items(0)
+                    Host.Find(Of TabControl)(dialog, "SSTab1").SelectedIndex = 1
+                    Host.Find(Of TextBox)(dialog, "TextPartFile").Text = "Tube"
+                    Host.Find(Of Button)(dialog, "CmdSearchPart").PerformClick()
+                    Dim found As ListViewItem = Host.Find(Of ListView)(dialog, "ListFolder").Items(0)
                     found.Focused = True
                     found.Selected = True
-                    Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Assert.Equal({"C1 | SV10Tube.sldprt | " & Path.Combine(host.Folder, "CADModels", "Valves", "Cartridges", "SV10Tube.sldprt")}, PartRows(form))
             Assert.Equal("", boxes.All)
@@ -225,11 +214,11 @@ Public Class PickerTests
         Dim host As New Host()
         Dim file As String = OldPicker(Path.Combine(host.Folder, "CADModels"),
             Sub(dialog)
-                Find(Of TabControl)(dialog, "TabControl1").SelectedIndex = 1
-                Find(Of TextBox)(dialog, "txtPartName").Text = "Coil12"
-                Find(Of Button)(dialog, "BtnSearch").PerformClick()
-                Find(Of ListView)(dialog, "ListViewFilePath").Items(0).Selected = True
-                Find(Of Button)(dialog, "cmdOK").PerformClick()
+                Host.Find(Of TabControl)(dialog, "TabControl1").SelectedIndex = 1
+                Host.Find(Of TextBox)(dialog, "txtPartName").Text = "Coil12"
+                Host.Find(Of Button)(dialog, "BtnSearch").PerformClick()
+                Host.Find(Of ListView)(dialog, "ListViewFilePath").Items(0).Selected = True
+                Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
             End Sub)
         Assert.Equal(Path.Combine(host.Folder, "CADModels", "Coils", "Coil12VDC.sldprt"), file)
     End Sub
@@ -242,13 +231,13 @@ Public Class PickerTests
         Dim doc As ModelDoc2 = host.Open()
         Dim valves As String = Path.Combine(host.Folder, "CADModels", "Valves")
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, valves.Replace("/", "\"))
+                    Host.Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, valves.Replace("/", "\"))
                     PickFile(dialog, "ReliefValve.sldprt")
-                    Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Dim chosen As String() = PartRows(form).Single().Split("|"c).Select(Function(c) c.Trim()).ToArray()
             Assert.Equal("ReliefValve.sldprt", chosen(1))
@@ -262,22 +251,22 @@ Public Class PickerTests
         Dim host As New Host()
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
-            Dim form As frmAssemblyInterface = OpenInterface(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
                     For Each file As String In {"Coil.sldprt", "CheckValve.sldprt"}
                         PickFile(dialog, file)
-                        Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                        Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
                     Next
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    Dim list As ListView = Find(Of ListView)(dialog, "LstCompSelectedFiles")
-                    Find(Of Button)(dialog, "cmdDelete").PerformClick() ' nothing focused yet: nothing to delete
+                    Dim list As ListView = Host.Find(Of ListView)(dialog, "LstCompSelectedFiles")
+                    Host.Find(Of Button)(dialog, "cmdDelete").PerformClick() ' nothing focused yet: nothing to delete
                     list.FocusedItem = list.Items(0)
-                    Find(Of Button)(dialog, "cmdDelete").PerformClick()
-                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdDelete").PerformClick()
+                    Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Assert.Equal({"CheckValve.sldprt"}, PartRows(form).Select(Function(r) r.Split("|"c)(1).Trim()).ToArray())
             Assert.Equal("", boxes.All)
