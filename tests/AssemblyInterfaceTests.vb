@@ -73,4 +73,21 @@ Public Class AssemblyInterfaceTests
                       "XPlug10.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a01",
                       "XPlug8.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a02"}, AutoAssembleTests.Placed(host, doc))
     End Sub
+    <Fact>
+    Public Sub AssembleDeletesPartsWhoseCavityIsGoneWhenAsked()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes(DialogResult.Yes)
+            PlacePlugs(host, doc)
+            CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Single(Function(c) c.Name2 = "XPlug8-1") _
+                .FindAttribute(host.App.DefineAttribute("VESTDefineAssemblyData"), 0).GetParameter("CavityGUID").SetStringValue("a cavity that is gone")
+            boxes.Texts.Clear()
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
+            form.cmdAssemble.PerformClick()
+            form.cmdCancel.PerformClick()
+            host.WaitForForms()
+            Assert.Contains("unreferenced", boxes.All, StringComparison.OrdinalIgnoreCase)
+        End Using
+        Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
+    End Sub
 End Class

@@ -18,17 +18,9 @@ Public Class PublicCallsTests
             Call New CAssemble(host.App, doc, "1000").Assemble()
             host.WaitForForms()
         End Using
-        Dim errors As Integer, warnings As Integer
-        doc.Save3(1, errors, warnings)
-        Dim file As String = doc.GetPathName()
-        Dim xml As XDocument = XDocument.Load(file)
-        xml.Descendants("Parameter").Single(Function(p) p.@value = "5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a02").@value = "a cavity that is gone"
-        xml.Save(file)
-
-        Dim app As New SldWorksClass()
-        Dim reopened As ModelDoc2 = app.OpenDoc6(file, 2, 0, "", errors, warnings)
-        Call New frmAssemblyInterface(app, reopened, "1000").ResolveExistingMates(app, reopened, Manifold(reopened))
-        Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(reopened.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
+        host.TagWithAGoneCavity(doc, "XPlug8-1")
+        Call New frmAssemblyInterface(host.App, doc, "1000").ResolveExistingMates(host.App, doc, Manifold(doc))
+        Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
     End Sub
 
     <Fact>
