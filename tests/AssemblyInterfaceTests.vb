@@ -79,8 +79,7 @@ Public Class AssemblyInterfaceTests
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes(DialogResult.Yes)
             PlacePlugs(host, doc)
-            CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Single(Function(c) c.Name2 = "XPlug8-1") _
-                .FindAttribute(host.App.DefineAttribute("VESTDefineAssemblyData"), 0).GetParameter("CavityGUID").SetStringValue("a cavity that is gone")
+            host.TagWithAGoneCavity(doc, "XPlug8-1")
             boxes.Texts.Clear()
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             form.cmdAssemble.PerformClick()

@@ -41,6 +41,12 @@ Public Class Host
         Return form
     End Function
 
+    ''' <summary>Retags a placed component with the id of a cavity the manifold does not have.</summary>
+    Public Sub TagWithAGoneCavity(ByVal doc As ModelDoc2, ByVal component As String)
+        CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Single(Function(c) c.Name2 = component) _
+            .FindAttribute(App.DefineAttribute("VESTDefineAssemblyData"), 0).GetParameter("CavityGUID").SetStringValue("a cavity that is gone")
+    End Sub
+
     Public Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True).Single(), T)
     End Function
