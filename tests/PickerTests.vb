@@ -89,6 +89,14 @@ Public Class PickerTests
         Host.Find(Of ListBox)(dialog, "lstFiles").SelectedItem = fileName
     End Sub
 
+    ''' <summary>Adds each file of the chosen folder to the selected list.</summary>
+    Private Shared Sub AddFiles(ByVal dialog As Form, ByVal ParamArray files As String())
+        For Each file As String In files
+            PickFile(dialog, file)
+            Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+        Next
+    End Sub
+
     ''' <summary>"ComponentID | PartFile | PartFilePath" of each row the part grid shows.</summary>
     Private Shared Function PartRows(ByVal form As Form) As String()
         Return Host.Find(Of DataGridView)(form, "datagridPartList").Rows.Cast(Of DataGridViewRow)() _
@@ -109,8 +117,7 @@ Public Class PickerTests
             SelectCADModel(form, "C1",
                 Sub(dialog)
                     Host.Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, Kits)
-                    PickFile(dialog, "SealKit.SLDASM")
-                    Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                    AddFiles(dialog, "SealKit.SLDASM")
                     Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Dim file As String = Path.Combine(host.Folder, "CADModels", "Seals", "Inch", "Kits", "SealKit.SLDASM").Replace("/", "\")
@@ -171,10 +178,7 @@ Public Class PickerTests
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "P1",
                 Sub(dialog)
-                    For Each file As String In {"OrificePlug.sldprt", "CheckValve.sldprt"}
-                        PickFile(dialog, file)
-                        Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
-                    Next
+                    AddFiles(dialog, "OrificePlug.sldprt", "CheckValve.sldprt")
                     Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Assert.Equal("3", Row(form, "P1").Cells(5).Value.ToString())
@@ -235,8 +239,7 @@ Public Class PickerTests
             SelectCADModel(form, "C1",
                 Sub(dialog)
                     Host.Find(Of TreeView)(dialog, "TreeView1").SelectedNode = Folder(dialog, valves.Replace("/", "\"))
-                    PickFile(dialog, "ReliefValve.sldprt")
-                    Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
+                    AddFiles(dialog, "ReliefValve.sldprt")
                     Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             Dim chosen As String() = PartRows(form).Single().Split("|"c).Select(Function(c) c.Trim()).ToArray()
@@ -254,10 +257,7 @@ Public Class PickerTests
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
-                    For Each file As String In {"Coil.sldprt", "CheckValve.sldprt"}
-                        PickFile(dialog, file)
-                        Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
-                    Next
+                    AddFiles(dialog, "Coil.sldprt", "CheckValve.sldprt")
                     Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
             SelectCADModel(form, "C1",
