@@ -65,6 +65,7 @@ Public Class AssemblyInterfaceTests
             host.WaitForForms()
             Assert.Equal("", boxes.All)
         End Using
+        Assert.Equal(0.5, CType(CType(doc.GetComponents(False), Object())(0), Component2).MaterialPropertyValues(7))
         Assert.Equal({"Coil.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a04",
                       "DirectionalValve.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a06",
                       "OrificeDisc.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09",
