@@ -20,16 +20,7 @@ Namespace VestLocalization
 
         ''' <summary>The text for the key, or the key itself when there is none.</summary>
         Public Function GetString(ByVal key As String) As String
-            Dim value As String = Nothing
-            If manager IsNot Nothing AndAlso Not String.IsNullOrEmpty(key) Then
-                Try
-                    value = manager.GetString(key)
-                Catch
-                    value = Nothing
-                End Try
-            End If
-            If value Is Nothing Then Return key
-            Return value
+            Return If(Lookup(key), key)
         End Function
 
         ''' <summary>
