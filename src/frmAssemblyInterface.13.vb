@@ -154,6 +154,9 @@ Partial Public Class frmAssemblyInterface
             ElseIf Not e.CellValue1 Is Nothing And e.CellValue2 Is Nothing Then
                 e.SortResult = -1
             ElseIf Not e.CellValue1 Is Nothing And Not e.CellValue2 Is Nothing Then
+                ' The "update required" icon has no Tag of its own; it sorts with the OK rows.
+                If e.CellValue1.Tag Is Nothing Then e.CellValue1.Tag = "O"
+                If e.CellValue2.Tag Is Nothing Then e.CellValue2.Tag = "O"
                 If e.CellValue1.Tag.ToString = e.CellValue2.Tag.ToString Then
                     e.SortResult = 0
                 ElseIf e.CellValue1.Tag.ToString.ToLower = "O".ToLower And e.CellValue2.Tag.ToString.ToLower = "F".ToLower Then
