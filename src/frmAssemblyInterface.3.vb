@@ -134,6 +134,13 @@ Partial Public Class frmAssemblyInterface
             oCavInfoList = New CavCollect()
             'Read through the Flange ports Attribute data stored on the model doc
             If GetCavList(oCavInfoList, oManifoldComp, False) Then
+                ' As in Load, a footprint's own cavity with orifice type 3 is also kept under its
+                ' orifice row's ID "CompID-PortApplicationName".
+                For I As Integer = 1 To oCavInfoList.Count
+                    With oCavInfoList.Item(I)
+                        If .IsFootPrint AndAlso .CavityID = .FootPrintID AndAlso .CavityTypeForOrifice.Trim = "3" Then oCavInfoList.Add(oCavInfoList.Item(I), .CompID & "-" & .PortApplicationName)
+                    End With
+                Next
                 ' The assembled-component collection is replaced wholesale; GUIDCavityColl and
                 ' InvalidCompColl are passed along with it.
                 AssembledCompColl = Global_Renamed.GetExistingAssembledComponents(oApp, oAssDoc, _

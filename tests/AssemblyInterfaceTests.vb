@@ -90,4 +90,55 @@ Public Class AssemblyInterfaceTests
         End Using
         Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub StatusSortOrdersAnUpdateRequiredRowWithTheOkRows()
+        Dim host As New Host()
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes()
+            PlacePlugs(host, doc)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
+            Dim cavities As DataGridView = Host.Find(Of DataGridView)(form, "datagridCompList")
+            Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
+            Dim x1 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X1")
+            Dim x2 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X2")
+            cavities.ClearSelection()
+            x1.Selected = True
+            parts.ClearSelection()
+            parts.Rows(0).Selected = True
+            Host.Find(Of Button)(form, "cmdDelete").PerformClick()
+            ' Mono's grid never raises SortCompare, so the test raises it as the .NET grid's sorter does.
+            Dim compare As New DataGridViewSortCompareEventArgs(cavities.Columns(2), x1.Cells(2).Value, x2.Cells(2).Value, x1.Index, x2.Index)
+            GetType(DataGridView).GetMethod("OnSortCompare", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {compare})
+            Assert.True(compare.Handled)
+            Assert.Equal(0, compare.SortResult)
+            form.cmdCancel.PerformClick()
+            host.WaitForForms()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondUpdateReplacesTheOrificePlugOfAFootprintPort()
+        Dim host As New Host("Manifold2")
+        Dim doc As ModelDoc2 = host.Open()
+        Using boxes As New MessageBoxes(DialogResult.Yes)
+            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
+            For Each pass As Integer In {1, 2}
+                If pass = 2 Then
+                    Host.Find(Of DataGridView)(form, "datagridPartList").Rows(0).Selected = True
+                    Host.Find(Of Button)(form, "cmdDelete").PerformClick()
+                End If
+                PickerTests.SelectCADModel(form, "F21-P", Sub(dialog)
+                                                              PickerTests.AddFiles(dialog, "OrificePlug.sldprt")
+                                                              Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
+                                                          End Sub)
+                form.cmdAssemble.PerformClick()
+                Application.DoEvents()
+                Assert.Equal({"OrificePlug.sldprt -> 9c4e7b10-2d3f-4a5b-8c6d-7e8f90a1b204"}, AutoAssembleTests.Placed(host, doc))
+            Next
+            form.cmdCancel.PerformClick()
+            host.WaitForForms()
+            Assert.Equal("", boxes.All)
+        End Using
+    End Sub
 End Class

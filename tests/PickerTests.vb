@@ -50,7 +50,7 @@ Public Class PickerTests
     End Sub
 
     ''' <summary>Selects the component's row of the Assembly interface, clicks "Select CAD Model" and lets drive work the picker.</summary>
-    Private Shared Sub SelectCADModel(ByVal form As frmAssemblyInterface, ByVal componentID As String, ByVal drive As Action(Of frmSelectPartFile))
+    Friend Shared Sub SelectCADModel(ByVal form As frmAssemblyInterface, ByVal componentID As String, ByVal drive As Action(Of frmSelectPartFile))
         Host.Find(Of DataGridView)(form, "datagridCompList").ClearSelection()
         Row(form, componentID).Selected = True
         Dim picker As frmSelectPartFile = Nothing
@@ -90,7 +90,7 @@ Public Class PickerTests
     End Sub
 
     ''' <summary>Adds each file of the chosen folder to the selected list.</summary>
-    Private Shared Sub AddFiles(ByVal dialog As Form, ByVal ParamArray files As String())
+    Friend Shared Sub AddFiles(ByVal dialog As Form, ByVal ParamArray files As String())
         For Each file As String In files
             PickFile(dialog, file)
             Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
