@@ -9,7 +9,7 @@ Public Class AssemblyInterfaceTests
     End Sub
 
     <Fact>
-    Public Sub OpeningListsEveryCavityWithTheStatusAndPartsPlacedBefore()
+    Public Sub OpeningListsEveryCavityWithTheStatusAndPartsPlacedBeforeAndTheStatusSortTakesEveryIcon()
         Dim host As New Host()
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
@@ -22,6 +22,17 @@ Public Class AssemblyInterfaceTests
             Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             Assert.Equal({"X1 XPlug10.sldprt", "X2 XPlug8.sldprt"}, parts.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToArray())
             Assert.Equal(Path.Combine(host.Folder, "CADModels"), form.txtPartFileDirectory.Text)
+            ' Deleting X1's part shows the "update required" icon. Mono's grid never raises SortCompare, so
+            ' the test raises it as the .NET grid's sorter does.
+            x1.Selected = True
+            parts.ClearSelection()
+            parts.Rows(0).Selected = True
+            Host.Find(Of Button)(form, "cmdDelete").PerformClick()
+            Dim x2 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X2")
+            Dim compare As New DataGridViewSortCompareEventArgs(cavities.Columns(2), x1.Cells(2).Value, x2.Cells(2).Value, x1.Index, x2.Index)
+            GetType(DataGridView).GetMethod("OnSortCompare", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {compare})
+            Assert.True(compare.Handled)
+            Assert.Equal(0, compare.SortResult)
             form.cmdCancel.PerformClick()
             host.WaitForForms()
         End Using
@@ -89,32 +100,6 @@ Public Class AssemblyInterfaceTests
             Assert.Contains("unreferenced", boxes.All, StringComparison.OrdinalIgnoreCase)
         End Using
         Assert.Equal({"Manifold-1", "XPlug10-1"}, CType(doc.GetComponents(False), Object()).Cast(Of Component2)().Select(Function(c) c.Name2).ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub StatusSortOrdersAnUpdateRequiredRowWithTheOkRows()
-        Dim host As New Host()
-        Dim doc As ModelDoc2 = host.Open()
-        Using boxes As New MessageBoxes()
-            PlacePlugs(host, doc)
-            Dim form As frmAssemblyInterface = host.OpenInterface(doc)
-            Dim cavities As DataGridView = Host.Find(Of DataGridView)(form, "datagridCompList")
-            Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
-            Dim x1 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X1")
-            Dim x2 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X2")
-            cavities.ClearSelection()
-            x1.Selected = True
-            parts.ClearSelection()
-            parts.Rows(0).Selected = True
-            Host.Find(Of Button)(form, "cmdDelete").PerformClick()
-            ' Mono's grid never raises SortCompare, so the test raises it as the .NET grid's sorter does.
-            Dim compare As New DataGridViewSortCompareEventArgs(cavities.Columns(2), x1.Cells(2).Value, x2.Cells(2).Value, x1.Index, x2.Index)
-            GetType(DataGridView).GetMethod("OnSortCompare", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {compare})
-            Assert.True(compare.Handled)
-            Assert.Equal(0, compare.SortResult)
-            form.cmdCancel.PerformClick()
-            host.WaitForForms()
-        End Using
     End Sub
 
     <Fact>
