@@ -17,7 +17,7 @@ Public Class AssemblyInterfaceTests
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             Dim cavities As DataGridView = Host.Find(Of DataGridView)(form, "datagridCompList")
             Assert.Equal({"C1", "F1", "O1", "P1", "X1", "X2", "X3"}, Column(cavities, 0).OrderBy(Function(s) s).ToArray())
-            Dim x1 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X1")
+            Dim x1 As DataGridViewRow = PickerTests.Row(form, "X1")
             Assert.Equal("O", CType(x1.Cells(2).Value, System.Drawing.Image).Tag)
             Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             Assert.Equal({"X1 XPlug10.sldprt", "X2 XPlug8.sldprt"}, parts.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToArray())
@@ -28,7 +28,7 @@ Public Class AssemblyInterfaceTests
             parts.ClearSelection()
             parts.Rows(0).Selected = True
             Host.Find(Of Button)(form, "cmdDelete").PerformClick()
-            Dim x2 As DataGridViewRow = cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "X2")
+            Dim x2 As DataGridViewRow = PickerTests.Row(form, "X2")
             Dim compare As New DataGridViewSortCompareEventArgs(cavities.Columns(2), x1.Cells(2).Value, x2.Cells(2).Value, x1.Index, x2.Index)
             GetType(DataGridView).GetMethod("OnSortCompare", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {compare})
             Assert.True(compare.Handled)
@@ -50,7 +50,7 @@ Public Class AssemblyInterfaceTests
             Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             For Each id As String In {"X1", "X2"}
                 cavities.ClearSelection()
-                cavities.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
+                PickerTests.Row(form, id).Selected = True
                 parts.ClearSelection()
                 parts.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = id).Selected = True
                 Host.Find(Of Button)(form, "cmdDelete").PerformClick()

@@ -103,7 +103,7 @@ Public Class PickerTests
             .Select(Function(r) String.Join(" | ", r.Cells(0).Value, r.Cells(1).Value, r.Cells(2).Value)).ToArray()
     End Function
 
-    Private Shared Function Row(ByVal form As Form, ByVal componentID As String) As DataGridViewRow
+    Friend Shared Function Row(ByVal form As Form, ByVal componentID As String) As DataGridViewRow
         Return Host.Find(Of DataGridView)(form, "datagridCompList").Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = componentID)
     End Function
 
