@@ -175,6 +175,27 @@ Partial Public Class frmAssemblyInterface
         End If
     End Sub
     ''' <summary>
+    ''' Sorts the rows on the status column by datagridCompList_SortCompare, which Mono's grid never
+    ''' raises. The order is worked out on a list first, as the handler looks rows up by index; a row
+    ''' with no status stays after one with a status whichever way the sort runs.
+    ''' </summary>
+    Private Sub SortByStatus(ByVal direction As System.ComponentModel.ListSortDirection)
+        Dim order As List(Of DataGridViewRow) = datagridCompList.Rows.Cast(Of DataGridViewRow)().ToList()
+        order.Sort(Function(row1, row2)
+                       Dim e As New DataGridViewSortCompareEventArgs(clmStatus, row1.Cells(clmStatus.Index).Value, row2.Cells(clmStatus.Index).Value, row1.Index, row2.Index)
+                       datagridCompList_SortCompare(datagridCompList, e)
+                       If direction = System.ComponentModel.ListSortDirection.Ascending Or (e.CellValue1 Is Nothing Xor e.CellValue2 Is Nothing) Then Return e.SortResult
+                       Return -e.SortResult
+                   End Function)
+        datagridCompList.Sort(Comparer(Of DataGridViewRow).Create(Function(row1, row2) order.IndexOf(row1).CompareTo(order.IndexOf(row2))))
+        clmStatus.HeaderCell.SortGlyphDirection = If(direction = System.ComponentModel.ListSortDirection.Ascending, SortOrder.Ascending, SortOrder.Descending)
+    End Sub
+
+    ''' <summary>A click on the Status header sorts by status, the other way from the last status sort.</summary>
+    Private Sub datagridCompList_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles datagridCompList.ColumnHeaderMouseClick
+        If e.ColumnIndex = clmStatus.Index Then SortByStatus(If(clmStatus.HeaderCell.SortGlyphDirection = SortOrder.Ascending, System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending))
+    End Sub
+    ''' <summary>
     ''' Stores the application, assembly and manifold component in the form's fields, which the
     ''' other handlers use later, so it must run before them. It then loads the cavity list and the
     ''' assembled components, and removes the components returned in InvalidCompColl.

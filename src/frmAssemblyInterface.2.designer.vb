@@ -397,7 +397,7 @@ Partial Class frmAssemblyInterface
         Me.clmStatus.HeaderText = "Status"
         Me.clmStatus.Name = "clmStatus"
         Me.clmStatus.ReadOnly = True
-        Me.clmStatus.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.clmStatus.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Programmatic
         Me.clmStatus.Width = 62
         '
         'clmUpdateRequired

@@ -526,7 +526,7 @@ Partial Public Class frmAssemblyInterface
             ' ID; a sort failure leaves the insertion order.
             Try
                 If AssembledCompColl.Count > 0 Then
-                    datagridCompList.Sort(clmStatus, System.ComponentModel.ListSortDirection.Descending)
+                    SortByStatus(System.ComponentModel.ListSortDirection.Descending)
                 Else
                     datagridCompList.Sort(clmCompID, System.ComponentModel.ListSortDirection.Ascending)
                 End If

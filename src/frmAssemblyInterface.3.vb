@@ -185,7 +185,7 @@ Partial Public Class frmAssemblyInterface
                     ' status column; otherwise it is sorted ascending on the ID. A sort that
                     ' throws is ignored and leaves the current order.
                     If AssembledCompColl.Count > 0 Then
-                        datagridCompList.Sort(clmStatus, System.ComponentModel.ListSortDirection.Descending)
+                        SortByStatus(System.ComponentModel.ListSortDirection.Descending)
                     Else
                         datagridCompList.Sort(clmCompID, System.ComponentModel.ListSortDirection.Ascending)
                     End If

@@ -22,17 +22,18 @@ Public Class AssemblyInterfaceTests
             Dim parts As DataGridView = Host.Find(Of DataGridView)(form, "datagridPartList")
             Assert.Equal({"X1 XPlug10.sldprt", "X2 XPlug8.sldprt"}, parts.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToArray())
             Assert.Equal(Path.Combine(host.Folder, "CADModels"), form.txtPartFileDirectory.Text)
-            ' Deleting X1's part shows the "update required" icon. Mono's grid never raises SortCompare, so
-            ' the test raises it as the .NET grid's sorter does.
+            ' Placed rows open on top. Deleting X1's part shows the "update required" icon, which sorts with
+            ' the OK rows; each click on the Status header turns the order of the rest.
+            Assert.Equal({"X3", "P1", "O1", "F1", "C1"}, Column(cavities, 0).Skip(2).ToArray())
             x1.Selected = True
             parts.ClearSelection()
             parts.Rows(0).Selected = True
             Host.Find(Of Button)(form, "cmdDelete").PerformClick()
-            Dim x2 As DataGridViewRow = PickerTests.Row(form, "X2")
-            Dim compare As New DataGridViewSortCompareEventArgs(cavities.Columns(2), x1.Cells(2).Value, x2.Cells(2).Value, x1.Index, x2.Index)
-            GetType(DataGridView).GetMethod("OnSortCompare", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {compare})
-            Assert.True(compare.Handled)
-            Assert.Equal(0, compare.SortResult)
+            For Each expected As String() In {New String() {"C1", "F1", "O1", "P1", "X3"}, New String() {"X3", "P1", "O1", "F1", "C1"}}
+                GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cavities, {New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+                Assert.Equal({"X1", "X2"}, Column(cavities, 0).Take(2).OrderBy(Function(s) s).ToArray())
+                Assert.Equal(expected, Column(cavities, 0).Skip(2).ToArray())
+            Next
             form.cmdCancel.PerformClick()
             host.WaitForForms()
         End Using
