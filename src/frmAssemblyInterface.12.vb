@@ -434,6 +434,7 @@ Partial Public Class frmAssemblyInterface
         ' Cancel leaves ComponentDataTable and the grid untouched.
         If frmSelectFile.ShowDialog = Windows.Forms.DialogResult.Cancel Then
             dtSelectedFiles = Nothing
+            frmSelectFile.Dispose()
             Exit Sub
         End If
         'Get Selected Files from selection form and assign it to dtSelectedFiles table object
@@ -486,6 +487,7 @@ Partial Public Class frmAssemblyInterface
         ' Passing 0 lets UpdateButtonsState switch to the actual single selected part row, if
         ' there is one.
         Call UpdateButtonsState(0)
+        frmSelectFile.Dispose()
         frmSelectFile = Nothing
     End Sub
 

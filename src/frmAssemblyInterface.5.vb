@@ -214,6 +214,7 @@ Partial Public Class frmAssemblyInterface
     frmSelectPartFileNew.oApp = oApp
     frmSelectPartFileNew.ShowDialog(Me)
     strCoil = strSelectedFile
+    frmSelectPartFileNew.Dispose()
     frmSelectPartFileNew = Nothing
   End Sub
 
@@ -246,6 +247,7 @@ Partial Public Class frmAssemblyInterface
     frmSelectPartFileNew.oApp = oApp
     frmSelectPartFileNew.ShowDialog(Me)
     strOverride = strSelectedFile
+    frmSelectPartFileNew.Dispose()
     frmSelectPartFileNew = Nothing
   End Sub
 
@@ -281,6 +283,7 @@ Partial Public Class frmAssemblyInterface
     frmSelectPartFileNew.oApp = oApp
     frmSelectPartFileNew.ShowDialog(Me)
     strValve = strSelectedFile
+    frmSelectPartFileNew.Dispose()
     frmSelectPartFileNew = Nothing
   End Sub
 #End Region

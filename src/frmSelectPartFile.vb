@@ -394,8 +394,10 @@ Public Class frmSelectPartFile
         Try
             MyLibraryDirInfo = New System.IO.DirectoryInfo(LibraryPath)
             ' The pattern places the typed text anywhere in the name, for example "valve" gives
-            ' "*valve*.sld*", and it searches every subfolder of LibraryPath.
-            MyFile = MyLibraryDirInfo.GetFiles("*" & FileName & "*.sld*", IO.SearchOption.AllDirectories)
+            ' "*valve*.sld*", and it searches every subfolder of LibraryPath. Names are matched in
+            ' lower case, as GetFiles' own pattern is case-sensitive under Mono.
+            Dim Pattern As String = ("*" & FileName & "*.sld*").ToLower
+            MyFile = MyLibraryDirInfo.GetFiles("*", IO.SearchOption.AllDirectories).Where(Function(f) f.Name.ToLower Like Pattern).ToArray()
             intI = 0
             For Each MyLibFile In MyFile
                 ' The wildcard also matches other extensions that start with .sld, so only part

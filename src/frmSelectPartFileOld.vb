@@ -133,8 +133,9 @@ Public Class frmSelectPartFileOld
             objDsInfo = New DirectoryInfo(LibraryPath)
             ' The pattern is the typed text plus "*", so this is a prefix match on file names
             ' across every subfolder; for example, "Core" finds "Core1.SLDPRT" but not
-            ' "BigCore.SLDPRT".
-            Dim arrFiles() As IO.FileInfo = objDsInfo.GetFiles(txtPartName.Text & "*", SearchOption.AllDirectories)
+            ' "BigCore.SLDPRT". Names are matched in lower case, as under Mono GetFiles' own pattern is
+            ' case-sensitive.
+            Dim arrFiles() As IO.FileInfo = objDsInfo.GetFiles("*", SearchOption.AllDirectories).Where(Function(f) f.Name.ToLower Like (txtPartName.Text & "*").ToLower).ToArray()
 
 
             Dim strCrFilename As FileInfo

@@ -53,15 +53,9 @@ Public Class PickerTests
     Friend Shared Sub SelectCADModel(ByVal form As frmAssemblyInterface, ByVal componentID As String, ByVal drive As Action(Of frmSelectPartFile))
         Host.Find(Of DataGridView)(form, "datagridCompList").ClearSelection()
         Row(form, componentID).Selected = True
-        Dim picker As frmSelectPartFile = Nothing
-        WhenShown(Of frmSelectPartFile)(Sub(dialog)
-                                            picker = dialog
-                                            drive(dialog)
-                                        End Sub)
+        WhenShown(drive)
         Host.Find(Of Button)(form, "cmdSelectPart").PerformClick()
         If DriveError IsNot Nothing Then Throw DriveError
-        ' The caller drops the closed dialog without disposing it; Mono's finalizer of such a form fails.
-        picker.Dispose()
     End Sub
 
     ''' <summary>Opens the old picker on the library as the Assembly interface does, lets drive work it and returns strSelectedFile.</summary>
@@ -70,7 +64,9 @@ Public Class PickerTests
         selected.SetValue(Nothing, "")
         WhenShown(drive)
         Using boxes As New MessageBoxes()
-            Call New frmSelectPartFileOld(library).ShowDialog()
+            Using picker As New frmSelectPartFileOld(library)
+                picker.ShowDialog()
+            End Using
             If DriveError IsNot Nothing Then Throw DriveError
             Assert.Equal("", boxes.All)
         End Using
@@ -190,7 +186,7 @@ Public Class PickerTests
     End Sub
 
     <Fact>
-    Public Sub SearchAddsTheFoundFileUnderItsName()
+    Public Sub SearchFindsAFileWhateverTheCaseTypedAndAddsItUnderItsName()
         Dim host As New Host()
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
@@ -198,7 +194,7 @@ Public Class PickerTests
             SelectCADModel(form, "C1",
                 Sub(dialog)
                     Host.Find(Of TabControl)(dialog, "SSTab1").SelectedIndex = 1
-                    Host.Find(Of TextBox)(dialog, "TextPartFile").Text = "Tube"
+                    Host.Find(Of TextBox)(dialog, "TextPartFile").Text = "tube"
                     Host.Find(Of Button)(dialog, "CmdSearchPart").PerformClick()
                     Dim found As ListViewItem = Host.Find(Of ListView)(dialog, "ListFolder").Items(0)
                     found.Focused = True
@@ -214,12 +210,12 @@ Public Class PickerTests
     End Sub
 
     <Fact>
-    Public Sub OldPickerSearchFindsPartsWhateverTheCaseOfTheirExtension()
+    Public Sub OldPickerSearchFindsPartsWhateverTheCaseOfTheirNameOrExtension()
         Dim host As New Host()
         Dim file As String = OldPicker(Path.Combine(host.Folder, "CADModels"),
             Sub(dialog)
                 Host.Find(Of TabControl)(dialog, "TabControl1").SelectedIndex = 1
-                Host.Find(Of TextBox)(dialog, "txtPartName").Text = "Coil12"
+                Host.Find(Of TextBox)(dialog, "txtPartName").Text = "coil12"
                 Host.Find(Of Button)(dialog, "BtnSearch").PerformClick()
                 Host.Find(Of ListView)(dialog, "ListViewFilePath").Items(0).Selected = True
                 Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
