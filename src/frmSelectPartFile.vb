@@ -395,8 +395,9 @@ Public Class frmSelectPartFile
             MyLibraryDirInfo = New System.IO.DirectoryInfo(LibraryPath)
             ' The pattern places the typed text anywhere in the name, for example "valve" gives
             ' "*valve*.sld*", and it searches every subfolder of LibraryPath. Names are matched in
-            ' lower case, as GetFiles' own pattern is case-sensitive under Mono.
-            Dim Pattern As String = ("*" & FileName & "*.sld*").ToLower
+            ' lower case, as GetFiles' own pattern is case-sensitive under Mono; a typed "[" or "#"
+            ' is bracketed, so that Like matches it as itself, as GetFiles' pattern did.
+            Dim Pattern As String = ("*" & FileName.Replace("[", "[[]").Replace("#", "[#]") & "*.sld*").ToLower
             MyFile = MyLibraryDirInfo.GetFiles("*", IO.SearchOption.AllDirectories).Where(Function(f) f.Name.ToLower Like Pattern).ToArray()
             intI = 0
             For Each MyLibFile In MyFile

@@ -134,8 +134,8 @@ Public Class frmSelectPartFileOld
             ' The pattern is the typed text plus "*", so this is a prefix match on file names
             ' across every subfolder; for example, "Core" finds "Core1.SLDPRT" but not
             ' "BigCore.SLDPRT". Names are matched in lower case, as under Mono GetFiles' own pattern is
-            ' case-sensitive.
-            Dim arrFiles() As IO.FileInfo = objDsInfo.GetFiles("*", SearchOption.AllDirectories).Where(Function(f) f.Name.ToLower Like (txtPartName.Text & "*").ToLower).ToArray()
+            ' case-sensitive; a typed "[" or "#" is bracketed, so that Like matches it as itself.
+            Dim arrFiles() As IO.FileInfo = objDsInfo.GetFiles("*", SearchOption.AllDirectories).Where(Function(f) f.Name.ToLower Like (txtPartName.Text.Replace("[", "[[]").Replace("#", "[#]") & "*").ToLower).ToArray()
 
 
             Dim strCrFilename As FileInfo

@@ -189,12 +189,14 @@ Public Class PickerTests
     Public Sub SearchFindsAFileWhateverTheCaseTypedAndAddsItUnderItsName()
         Dim host As New Host()
         Dim doc As ModelDoc2 = host.Open()
+        Dim cartridges As String = Path.Combine(host.Folder, "CADModels", "Valves", "Cartridges")
+        File.Move(Path.Combine(cartridges, "SV10Tube.sldprt"), Path.Combine(cartridges, "SV#10Tube.sldprt"))
         Using boxes As New MessageBoxes()
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
             SelectCADModel(form, "C1",
                 Sub(dialog)
                     Host.Find(Of TabControl)(dialog, "SSTab1").SelectedIndex = 1
-                    Host.Find(Of TextBox)(dialog, "TextPartFile").Text = "tube"
+                    Host.Find(Of TextBox)(dialog, "TextPartFile").Text = "sv#10tube"
                     Host.Find(Of Button)(dialog, "CmdSearchPart").PerformClick()
                     Dim found As ListViewItem = Host.Find(Of ListView)(dialog, "ListFolder").Items(0)
                     found.Focused = True
@@ -202,7 +204,7 @@ Public Class PickerTests
                     Host.Find(Of Button)(dialog, "cmdAddinSelectedList").PerformClick()
                     Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
                 End Sub)
-            Assert.Equal({"C1 | SV10Tube.sldprt | " & Path.Combine(host.Folder, "CADModels", "Valves", "Cartridges", "SV10Tube.sldprt")}, PartRows(form))
+            Assert.Equal({"C1 | SV#10Tube.sldprt | " & Path.Combine(cartridges, "SV#10Tube.sldprt")}, PartRows(form))
             Assert.Equal("", boxes.All)
             form.Close()
         End Using
