@@ -229,8 +229,9 @@ Public Class frmSelectPartFile
         If lstFiles.Text.Trim <> String.Empty Then
             txtSelectedPart.Text = lstFiles.Text
             ' Full path is the tree prefix, the node path and the file name, for example "C:\Lib"
-            ' & "\" & "Models\Sub" & "\" & "a.sldprt".
-            FullFilePath = TreeViewLibraryPath & "\" & TreeView1.SelectedNode.FullPath & "\" & lstFiles.Text
+            ' & "\" & "Models\Sub" & "\" & "a.sldprt"; with an empty prefix the node path is the
+            ' whole folder.
+            FullFilePath = IIf(TreeViewLibraryPath <> "", TreeViewLibraryPath & "\", "") & TreeView1.SelectedNode.FullPath & "\" & lstFiles.Text
             grpPreView.Text = resManager.GetString("Preview") & " : " & lstFiles.Text
             ShowPreviewWinAPI(FullFilePath, Me.PictureBox1)
         End If
@@ -404,9 +405,8 @@ Public Class frmSelectPartFile
                 ' The wildcard also matches other extensions that start with .sld, so only part
                 ' and assembly files are kept, compared in lower case.
                 If MyLibFile.Extension.ToLower = ".SLDPRT".ToLower Or MyLibFile.Extension.ToLower = ".SLDASM".ToLower Then
-                    ' The whole attribute set is compared with Hidden alone, so a file is skipped
-                    ' only when Hidden is its single attribute.
-                    If MyLibFile.Attributes <> System.IO.FileAttributes.Hidden Then
+                    ' A file carrying Hidden, whatever its other attributes, is skipped.
+                    If (MyLibFile.Attributes And System.IO.FileAttributes.Hidden) = 0 Then
                         ' The array grows by one per kept file and stays Nothing when none passed,
                         ' which the check below relies on.
                         ReDim Preserve RecordFile(intI)
@@ -521,7 +521,7 @@ Public Class frmSelectPartFile
         If SSTab1.SelectedIndex = 0 Then
             ' Folders tab: the path comes from the selected node and the file highlighted in
             ' lstFiles. With no file highlighted FileName stays empty and nothing is added.
-            Global_Renamed.strSelectedFile = Me.TreeViewLibraryPath & "\" & Me.TreeView1.SelectedNode.FullPath & "\" & Me.lstFiles.Text
+            Global_Renamed.strSelectedFile = IIf(Me.TreeViewLibraryPath <> "", Me.TreeViewLibraryPath & "\", "") & Me.TreeView1.SelectedNode.FullPath & "\" & Me.lstFiles.Text
             FileName = Me.lstFiles.Text
         ElseIf ListFolder.Items.Count > 0 Then
             If ListFolder.FocusedItem IsNot Nothing Then
@@ -537,7 +537,7 @@ Public Class frmSelectPartFile
         LstCompSelectedFiles.SelectedIndices.Clear()
         'Cannot add more than 1 cad model for unmerged orifices
         If SelectedCavityType = CInt(Global_Renamed.CavityTypeOrifice.UnMergedOrifice).ToString And LstCompSelectedFiles.Items.Count > 0 Then
-            MsgBox("YouCanntAddMoreThan1CadModelForUnmergedOrifice")
+            MsgBox(resManager.GetString("YouCanntAddMoreThan1CadModelForUnmergedOrifice"))
             Exit Sub
         End If
         ' No check for duplicates, so the same file can be added more than once.
@@ -748,6 +748,7 @@ Public Class frmSelectPartFile
             varPictureDisp = swApp.GetPreviewBitmap(strFileName, varConfgs(0))
             oImgPic = New Image_PictureDispConverter()
             oImg = oImgPic.GetImageFromIPictureDisp(varPictureDisp)
+            If oPictureBox.BackgroundImage IsNot Nothing Then oPictureBox.BackgroundImage.Dispose() ' frees the previous preview
             oPictureBox.BackgroundImage = oImg
             oPictureBox.Refresh()
             oImgPic.Dispose()
@@ -770,6 +771,7 @@ Public Class frmSelectPartFile
             filew = ShellFile.FromFilePath(strFileName)
             oBmp = filew.Thumbnail.ExtraLargeBitmap
             oPictureBox.BackColor = Color.White
+            If oPictureBox.BackgroundImage IsNot Nothing Then oPictureBox.BackgroundImage.Dispose() ' frees the previous preview
             oPictureBox.BackgroundImage = oBmp
             oPictureBox.Refresh()
             oBmp = Nothing

@@ -183,11 +183,12 @@ Public Class frmSelectPartFileOld
         If (oThisNode.Parent Is Nothing) Then
             ' Root nodes keep the parent of the library folder in Tag, and FullPath starts with
             ' the root label, so for "C:\Lib\Molds" the root resolves to "C:\Lib" & "\" & "Molds".
-            PopulateFileList(oThisNode.Tag & "\" & oThisNode.FullPath)
+            ' An empty Tag means the root label is the whole library path.
+            PopulateFileList(IIf(oThisNode.Tag <> "", oThisNode.Tag & "\", "") & oThisNode.FullPath)
         Else
             ' For a direct child "Core" of that root, Parent.Tag is "C:\Lib" and FullPath is
             ' "Molds\Core", which gives "C:\Lib\Molds\Core".
-            PopulateFileList(oThisNode.Parent.Tag & "\" & oThisNode.FullPath)
+            PopulateFileList(IIf(oThisNode.Parent.Tag <> "", oThisNode.Parent.Tag & "\", "") & oThisNode.FullPath)
         End If
         oThisNode = Nothing
 
@@ -272,10 +273,9 @@ Public Class frmSelectPartFileOld
                 Dim fldrs As Folders = fldr.SubFolders
 
                 For Each fldr In fldrs
-                    ' The comparison is for equality, so only folders whose attributes are exactly
-                    ' Directory are added; folders that also carry flags such as Hidden or
-                    ' ReadOnly are skipped along with their subtrees.
-                    If fldr.Attributes = FileAttribute.Directory Then
+                    ' Folders that carry Hidden or System are skipped along with their subtrees;
+                    ' other flags such as ReadOnly or Archive do not matter.
+                    If (fldr.Attributes And (FileAttribute.Hidden Or FileAttribute.System)) = 0 Then
                         oNewNode = oNode.Nodes.Add(pos, fldr.Name)
                         oNewNode.Tag = oNode.Tag
                         PopulateDirectoryStructureToTreeNode(oNewNode, 1, tempLibPath)
@@ -373,9 +373,9 @@ Public Class frmSelectPartFileOld
                 If (selectedPath.Parent Is Nothing) Then
                     ' The path is rebuilt the same way as in the node click handler, so the file
                     ' name is added to the folder path whose files are showing in lstFiles.
-                    strSelectedFile = selectedPath.Tag & "\" & selectedPath.FullPath & "\" & strFilename
+                    strSelectedFile = IIf(selectedPath.Tag <> "", selectedPath.Tag & "\", "") & selectedPath.FullPath & "\" & strFilename
                 Else
-                    strSelectedFile = selectedPath.Parent.Tag & "\" & selectedPath.FullPath & "\" & strFilename
+                    strSelectedFile = IIf(selectedPath.Parent.Tag <> "", selectedPath.Parent.Tag & "\", "") & selectedPath.FullPath & "\" & strFilename
                 End If
                 Me.Close()
                 Exit Sub

@@ -4,6 +4,8 @@
 Namespace Scripting
     Public Enum FileAttribute
         Normal = 0
+        Hidden = 2
+        System = 4
         Directory = 16
     End Enum
 

@@ -129,6 +129,7 @@ Public Class PickerTests
     Public Sub OldPickerReturnsTheFileChosenInADeepFolder()
         Dim host As New Host()
         AddSeals(host)
+        IO.File.SetAttributes(Path.Combine(host.Folder, "CADModels", "Seals", "Inch"), FileAttributes.Directory Or FileAttributes.ReadOnly) ' a read-only folder on the way
         Dim rootFiles As String() = Nothing
         Dim file As String = OldPicker(Path.Combine(host.Folder, "CADModels"),
             Sub(dialog)
@@ -139,6 +140,19 @@ Public Class PickerTests
             End Sub)
         Assert.Contains("SolenoidValve.SLDASM", rootFiles)
         Assert.Equal(Path.Combine(host.Folder, "CADModels", "Seals", "Inch", "Kits", "SealKit.SLDASM").Replace("/", "\"), file)
+    End Sub
+
+    <Fact>
+    Public Sub OldPickerReturnsTheFileOfALibraryPathEndingInASeparator()
+        Dim host As New Host()
+        Dim valves As String = Path.Combine(host.Folder, "CADModels", "Valves").Replace("/", "\")
+        Dim file As String = OldPicker(Path.Combine(host.Folder, "CADModels").Replace("/", "\") & "\",
+            Sub(dialog)
+                ClickFolder(dialog, valves)
+                PickFile(dialog, "ReliefValve.sldprt")
+                Host.Find(Of Button)(dialog, "cmdOK").PerformClick()
+            End Sub)
+        Assert.Equal(valves & "\ReliefValve.sldprt", file)
     End Sub
 
     <Fact>
@@ -242,7 +256,7 @@ Public Class PickerTests
                 End Sub)
             Dim chosen As String() = PartRows(form).Single().Split("|"c).Select(Function(c) c.Trim()).ToArray()
             Assert.Equal("ReliefValve.sldprt", chosen(1))
-            Assert.True(IO.File.Exists(chosen(2).Replace("\", "/")))
+            Assert.Equal(Path.Combine(valves, "ReliefValve.sldprt").Replace("/", "\"), chosen(2))
             form.Close()
         End Using
     End Sub
