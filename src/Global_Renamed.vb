@@ -1304,16 +1304,17 @@ Module Global_Renamed
     ''' creates that group, the group is resorted, and the source group is removed once it is empty.
     ''' </summary>
     Public Sub UpdateAssembledCollForrifice(ByRef AssembledCompColl As Collection, ByVal CavInfoList As CavCollect)
-        For i As Short = 1 To AssembledCompColl.Count
+        For i As Short = AssembledCompColl.Count To 1 Step -1
             ' Each group and each part has its own Try, so a failure on one does not stop the
-            ' others from being processed.
+            ' others from being processed. Both loops run backwards, so a removed part or group
+            ' does not shift one that is still to be visited.
             Try
                 ' CurComp is a copy of the stored structure, but its PartFiles list is shared, so
                 ' removing the part below also changes the stored group. The same holds for
                 ' curdispVariant when a part is added to an existing group.
                 Dim CurComp As AssembledComponent = AssembledCompColl(i)
                 Dim CompId As String = CurComp.CompID
-                For j As Short = 0 To CurComp.PartFiles.Count - 1
+                For j As Short = CurComp.PartFiles.Count - 1 To 0 Step -1
                     Dim CurPart As PartFile = CurComp.PartFiles(j)
                     Try
                         If CurPart.PartFileType = AssembleFileType.OrificePlug Or CurPart.PartFileType = AssembleFileType.OrificeDisc Then

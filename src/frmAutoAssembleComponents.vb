@@ -538,6 +538,7 @@ Public Class frmAutoAssembleComponents
                             End If
 
                             strValveList(i) = row.Item(2).ToString
+                            i = i + 1
                         End If
                         ComponentPartModelCheck = True
                     End If
@@ -552,8 +553,8 @@ Public Class frmAutoAssembleComponents
                         Array.Resize(strValveList, strValveList.Length + 1)
                     End If
 
-                    ' The valve slot comes from i, which counts non-orifice rows only. The first
-                    ' such row also sets PlugFile and makes the result True.
+                    ' The valve slot comes from i, which counts the rows written to the valve list.
+                    ' The list's first row also sets PlugFile and makes the result True.
                     strValveList(i) = row.Item(2).ToString
                     If (i = 0) Then
                         PlugFile = row.Item(2).ToString

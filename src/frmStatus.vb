@@ -157,6 +157,7 @@ Public Class frmStatus
         Dim PartFileObject() As String
         Dim PartFilePathFoot As String
         Dim PartFileObjectFoot() As String
+        Dim undoRecording As Boolean
 
         Try
 
@@ -249,7 +250,7 @@ Public Class frmStatus
             Application.DoEvents()
             ' Every insertion, and any deletion IsAlreadyAssembled makes, falls inside this
             ' record, so one undo named AssemblePlugs reverses the whole run.
-            assemblyDoc.Extension.StartRecordingUndoObject()
+            undoRecording = assemblyDoc.Extension.StartRecordingUndoObject()
             swDoc = manifoldComponent.GetModelDoc
             currUOM = layoutVariables.getMDToolsUnitOfMeasurement(swApp, swDoc)
             ' Any unit other than millimetres, such as centimetres or inches, selects the "Inch"
@@ -267,6 +268,10 @@ Public Class frmStatus
             Dim IsMissing As Boolean
             Dim ColNotAvail As Collection
             ColNotAvail = New Collection
+            ' A footprint plug goes through the pattern placement, which takes its footprint's
+            ' cavities from every cavity of the manifold.
+            assembleCav.oCavInfoList = New CavCollect
+            assembleCav.GetCavList(assembleCav.oCavInfoList, manifoldComponent, False)
             ' CavCollect is indexed from 1 to Count.
             For cavCounter3 = 1 To cavityCollection.Count
                 cavInfo4 = cavityCollection.Item(cavCounter3)
@@ -323,6 +328,8 @@ Public Class frmStatus
             End If
             Me.Close()
         Catch ex1
+            ' An error after the undo record started still closes the record.
+            If undoRecording Then assemblyDoc.Extension.FinishRecordingUndoObject(resManager.GetString("AssemblePlugs"))
             MsgBox(ex1.Message(), MsgBoxStyle.Critical, resManager.GetString("AssemblePlugs"))
             Me.Close()
         End Try
@@ -406,9 +413,8 @@ Public Class frmStatus
         If oColl.Count >= 1 Then
             For jindex As Integer = 1 To oColl.Count
                 oCav = oColl.Item(jindex)
-                ' Only the argument is lowercased, so a stored FootPrintID matches only if it is
-                ' already lowercase.
-                If oCav.FootPrintID = cavityFootprintId.ToLower() And oCav.IsFootPrint = True Then
+                ' Both IDs are lowercased, so the footprint IDs match ignoring case.
+                If oCav.FootPrintID.ToLower() = cavityFootprintId.ToLower() And oCav.IsFootPrint = True Then
                     If oCav.CavityType.ToLower() = "DH".ToLower Then
                         iDH += 1
                     End If

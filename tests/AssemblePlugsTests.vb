@@ -70,6 +70,20 @@ Public Class AssemblePlugsBranchTests
     End Sub
 
     <Fact>
+    Public Sub AFootprintXPortWhoseIdHoldsCapitalsGetsItsPlug()
+        Dim host As New Host()
+        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
+        Dim xml As XDocument = XDocument.Load(part)
+        Dim x1 As XElement = xml.Descendants("Attribute").First(Function(a) a.Elements().Any(Function(p) p.@value = "X1"))
+        x1.Elements().Single(Function(p) p.@name = "CavityType").@value = "DH"
+        x1.Add(<Parameter name="IsFootPrint" type="string" value="True"/>, <Parameter name="FootPrintID" type="string" value="FP1"/>)
+        xml.Save(part)
+        Dim doc As ModelDoc2 = host.Open()
+        RunPlugs(host, doc)
+        Assert.Contains(CType(doc.GetComponents(False), Object()).Cast(Of Component2)(), Function(c) c.GetPathName().EndsWith("XPlug10.sldprt"))
+    End Sub
+
+    <Fact>
     Public Sub AnInvalidPlugLibraryEndsWithItsErrorAndClosesTheForm()
         Dim host As New Host()
         File.WriteAllText(Path.Combine(host.Folder, "ElreZa.ini"), "LibraryPath=NoSuchLibrary" & vbLf & "AssemblyLibraryPath=CADModels")
@@ -77,5 +91,6 @@ Public Class AssemblePlugsBranchTests
         Assert.Contains("NoSuchLibrary", RunPlugs(host, doc))
         Assert.False(Application.OpenForms.OfType(Of frmStatus)().Any())
         Assert.Single(CType(doc.GetComponents(False), Object()))
+        Assert.Equal(1, CType(doc.Extension, ModelDocExtensionClass).UndoCount)
     End Sub
 End Class

@@ -33,6 +33,21 @@ Public Class AutoAssembleTests
     End Sub
 
     <Fact>
+    Public Sub AnOrificePlugLinkedBeforeAValveIsPlacedWithItAndInNoLaterCavity()
+        Dim host As New Host()
+        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
+        Dim xml As XDocument = XDocument.Load(part)
+        Dim data As XElement = xml.Descendants("Parameter").Single(Function(p) p.@name = "ManifoldData")
+        data.@value = data.@value.Replace("<LinkedCADFile FileName=""SolenoidValve", "<LinkedCADFile FileName=""OrificePlug.sldprt"" FolderPath=""C:\Models""/><LinkedCADFile FileName=""SolenoidValve")
+        xml.Save(part)
+        Dim doc As ModelDoc2 = host.Open()
+        Assert.Equal("", RunAuto(host, doc))
+        Assert.Equal({"DirectionalValve.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a06",
+                      "OrificePlug.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a04",
+                      "SolenoidValve.SLDASM -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a04"}, Placed(host, doc).Where(Function(s) s.EndsWith("a04") OrElse s.EndsWith("a06")).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyAssemblyIsReportedAndTheFormCloses()
         Dim host As New Host()
         File.WriteAllText(Path.Combine(host.Folder, "Manifold", "Empty.SLDASM"), "<Assembly/>")
