@@ -9,7 +9,7 @@ Partial Public Class frmAssemblyInterface
 
     ''' <summary>
     ''' Returns True when the transformed, unit-length axis of oEdge matches the transformed,
-    ''' unit-length normal of oPlane under one of the sign patterns tested at the end. The ByRef
+    ''' unit-length normal of oPlane or its reverse, that is, when the two are parallel. The ByRef
     ''' arguments are never reassigned here, so the caller's references are left as they were.
     ''' </summary>
     Private Function IsEdgeNormalToPlane(ByRef oEdge As SldWorks.Entity, ByRef oTransED As SldWorks.MathTransform, ByRef oPlane As SldWorks.Entity, ByRef oTransPL As SldWorks.MathTransform) As Boolean
@@ -107,17 +107,12 @@ Partial Public Class frmAssemblyInterface
             Pnt2Arr(2) = Pnt2Arr(2) / isGtZero
         End If
 
-        ' The first branch accepts equal unit vectors, and each of the next three accepts them
-        ' when exactly one component is negated. For example, axis (1, 0, 0) against normal (−1,
-        ' 0, 0) passes the second branch because 1 + (−1) is zero. A vector negated in two or
-        ' three non-zero components matches no branch and gives False.
+        ' The first branch accepts equal unit vectors and the second opposite ones. For example,
+        ' axis (0.6, 0.8, 0) against normal (−0.6, −0.8, 0) passes the second branch, while
+        ' (0.6, −0.8, 0) is not parallel and matches no branch, giving False.
         If oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
             bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) + Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
-            bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) + Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
-            bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) + Pnt2Arr(2)) Then
+        ElseIf oUtility.IsTendsToZero(SubMathVector(0) + Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) + Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) + Pnt2Arr(2)) Then
             bRetVal = True
         Else
             bRetVal = False
@@ -221,15 +216,11 @@ Partial Public Class frmAssemblyInterface
             Pnt2Arr(2) = Pnt2Arr(2) / isGtZero
         End If
 
-        ' Uses the same four sign patterns as the plane version, so (0, 1, 0) against (0, −1, 0)
-        ' is accepted by the third branch.
+        ' Uses the same two tests as the plane version, so (0, 1, 0) against (0, −1, 0) is
+        ' accepted by the second branch.
         If oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
             bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) + Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
-            bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) + Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) - Pnt2Arr(2)) Then
-            bRetVal = True
-        ElseIf oUtility.IsTendsToZero(SubMathVector(0) - Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) - Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) + Pnt2Arr(2)) Then
+        ElseIf oUtility.IsTendsToZero(SubMathVector(0) + Pnt2Arr(0)) And oUtility.IsTendsToZero(SubMathVector(1) + Pnt2Arr(1)) And oUtility.IsTendsToZero(SubMathVector(2) + Pnt2Arr(2)) Then
             bRetVal = True
         Else
             bRetVal = False

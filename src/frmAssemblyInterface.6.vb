@@ -22,9 +22,8 @@ Partial Public Class frmAssemblyInterface
     ''' <returns>Returns True if Success False otherwise</returns>
     ''' <remarks></remarks>
     Public Function AssembleComponent(ByRef oManifoldComp As Component2, ByRef oCavityInfo As CavityInfo, ByRef strValveFile As String, ByRef strCoilFile As String, ByRef strOverrideFile As String) As Boolean
-        ' Stays False unless the chosen placement routine returns without throwing; the
-        ' Boolean those routines return is ignored, so a routine that exits early with False
-        ' still yields True here.
+        ' Stays False unless the chosen placement routine returns True without throwing; a
+        ' routine that exits early with False leaves it False here.
         Dim Success As Boolean
         ' The branches are tested in order, so a footprint cavity is patterned even when
         ' IsSunCavity is also set.
@@ -34,16 +33,16 @@ Partial Public Class frmAssemblyInterface
             ' Condition 1 : check pattern footprint
             ' In case of Footprint, first component should be Superbase
             If oCavityInfo.IsFootPrint = True Then
-                AssemblePattern(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile)
+                If Not AssemblePattern(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile) Then Exit Try
             ElseIf oCavityInfo.IsSunCavity = True Then
-                AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile)
+                If Not AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile) Then Exit Try
             ElseIf (Math.Abs(oCavityInfo.Step0Angle - 90) < 0.00001) Then
                 ' A step angle within 0.00001 of 90 counts as square and gets the spot-face
                 ' placement, e.g. 89.999995 qualifies but 89.9999 (difference 0.0001) falls
                 ' through to the expander-plug path.
-                AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile)
+                If Not AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile) Then Exit Try
             Else
-                AssembleExpanderPlug(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile)
+                If Not AssembleExpanderPlug(oManifoldComp, oCavityInfo, strValveFile, strCoilFile, strOverrideFile) Then Exit Try
             End If
             ' Lets the form repaint and process pending messages after the long SolidWorks
             ' calls.
@@ -61,8 +60,8 @@ Partial Public Class frmAssemblyInterface
     ''' <summary>
     ''' Same routing as the overload above, but takes an ordered list of part or assembly paths.
     ''' The expander-plug branch uses only the first entry, with empty coil and override paths.
-    ''' A Nothing array throws there and returns False, while the footprint and spot-face
-    ''' branches accept it and still return True.
+    ''' A Nothing array throws there and returns False; the footprint and spot-face routines
+    ''' return False for it, and so does this function.
     ''' </summary>
     Public Function AssembleComponent(ByVal oManifoldComp As Component2, ByVal oCavityInfo As CavityInfo, ByVal strValveList As String()) As Boolean
         Dim Success As Boolean
@@ -72,13 +71,13 @@ Partial Public Class frmAssemblyInterface
             ' Condition 1 : check pattern footprint
             ' In case of Footprint, first component should be Superbase
             If oCavityInfo.IsFootPrint = True Then
-                AssemblePattern(oManifoldComp, oCavityInfo, strValveList)
+                If Not AssemblePattern(oManifoldComp, oCavityInfo, strValveList) Then Exit Try
             ElseIf oCavityInfo.IsSunCavity = True Then
-                AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveList)
+                If Not AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveList) Then Exit Try
             ElseIf (Math.Abs(oCavityInfo.Step0Angle - 90) < 0.00001) Then
-                AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveList)
+                If Not AssembleValvesWithSpotFaceOfCavity(oManifoldComp, oCavityInfo, strValveList) Then Exit Try
             Else
-                AssembleExpanderPlug(oManifoldComp, oCavityInfo, strValveList(0), "", "")
+                If Not AssembleExpanderPlug(oManifoldComp, oCavityInfo, strValveList(0), "", "") Then Exit Try
             End If
             System.Windows.Forms.Application.DoEvents()
             'Sucessfully said that function is completed
@@ -273,7 +272,8 @@ Partial Public Class frmAssemblyInterface
     ''' <summary>
     ''' Places each listed valve in order and mates it to the cavity or to the valve placed
     ''' before it. It returns False if the list is Nothing, the cavity axis cannot be found, a
-    ''' file fails to load, or plane lookup fails; valves already added remain in the assembly.
+    ''' file fails to load, plane lookup fails or placing a valve throws; valves already added
+    ''' remain in the assembly.
     ''' </summary>
     Private Function AssembleValvesWithSpotFaceOfCavity(ByVal oComponent As Component2, ByVal oCavInfo As CavityInfo, ByVal strValveList As String()) As Boolean
         Dim Success As Boolean, bRet As Boolean
@@ -311,23 +311,21 @@ Partial Public Class frmAssemblyInterface
             oFirstCavEdge = Nothing
             oCavityEdge = Nothing
             oFirstValveMateAxis = Nothing
-            ' Only the entry at LBound gets the cavity mates. If that entry is empty, the next
-            ' valve takes the chaining branch with Nothing references, and its mates are
-            ' skipped by the guards.
+            ' Only the first valve placed gets the cavity mates; empty entries before it are
+            ' skipped, and each later valve is chained to the one placed before it.
             For i As Integer = LBound(strValveList) To UBound(strValveList)
-                ' An exception for one valve is swallowed here, so the loop goes on to the
-                ' next entry without updating the carried references.
+                ' An exception for one valve closes its document, is shown, and ends the
+                ' placement with False.
                 Try
                     Dim strValveFilePath As String
                     strValveFilePath = strValveList(i)
                     If strValveFilePath <> String.Empty Then
 
 
-                        ' Compares, case-sensitively, the text after the first dot. For
-                        ' example, C:\Valves\V1.SLDASM gives SLDASM and opens as an assembly,
-                        ' while any other extension, including lowercase sldasm, opens as a
-                        ' part.
-                        If Split(strValveFilePath, ".")(1) = "SLDASM" Then
+                        ' The file's extension, in any case, picks the type. For example,
+                        ' C:\Valves.New\V1.sldasm opens as an assembly, while any other
+                        ' extension opens as a part.
+                        If strValveFilePath.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                             swModelDoc = oApp.OpenDoc6(strValveFilePath, swDocumentTypes_e.swDocASSEMBLY, 0, "", errcode, warnings)
                         Else
                             swModelDoc = oApp.OpenDoc6(strValveFilePath, swDocumentTypes_e.swDocPART, 0, "", errcode, warnings)
@@ -348,7 +346,10 @@ Partial Public Class frmAssemblyInterface
                         'Adding a component sometimes fails because the file cannot be opened; opening the file before adding the component prevents this.
 
                         'Gets coil Planes
-                        If Not GetPlaneAndAxis(oCompValveToAssemble, oFirstValveMatePlane, oValveEdge, oCavEdgeRef, oCavEdge) Then Exit Function
+                        If Not GetPlaneAndAxis(oCompValveToAssemble, oFirstValveMatePlane, oValveEdge, oCavEdgeRef, oCavEdge) Then
+                            oApp.CloseDoc(strValveFilePath)
+                            Exit Function
+                        End If
 
                         ' The valve's own document is closed only after the component is in
                         ' the assembly and its planes and edges have been collected.
@@ -357,7 +358,7 @@ Partial Public Class frmAssemblyInterface
                         ' clears the selection and the following Select4(True) appends, so
                         ' every AddMate3 call sees exactly the two entities just picked, both
                         ' with mark 1.
-                        If i = LBound(strValveList) Then
+                        If oPrevComp Is Nothing Then
 
                             'Add Mate
                             If Not (oCylinderAxisRef Is Nothing) And Not (oFirstValveMatePlane Is Nothing) Then
@@ -463,11 +464,12 @@ Partial Public Class frmAssemblyInterface
                         oPrevComp = oCompValveToAssemble
                     End If
                 Catch ex As Exception
-
+                    oApp.CloseDoc(strValveList(i))
+                    MsgBox(Err.Description, MsgBoxStyle.Information, "MDTools 960")
+                    Exit Function
                 End Try
             Next
-            ' Success is set only here, after the loop; per-valve failures caught in the inner
-            ' block do not prevent it.
+            ' Success is set only here, after every valve was placed.
             System.Windows.Forms.Application.DoEvents()
             'Sucessfully said that function is completed
             Success = True
@@ -503,8 +505,7 @@ Partial Public Class frmAssemblyInterface
     ''' <returns>Returns True if Success False otherwise</returns>
     ''' <remarks></remarks>
     Private Function AssemblePattern(ByVal oComp As Component2, ByVal oCavityInfo As CavityInfo, ByVal strValveList As String()) As Boolean
-        ' Returns True once the pattern routine has been called, whatever that routine
-        ' returns.
+        ' Returns True once the pattern routine has returned True.
         Dim Success As Boolean
         Dim iTotalLayout As Integer
         Try
@@ -517,7 +518,7 @@ Partial Public Class frmAssemblyInterface
             ' placed.
             If oFootPrintCavInfoColl.Count = 0 Then Exit Function
 
-            AssemblePatternWithBHAndLP(oComp, oFootPrintCavInfoColl, strValveList, iTotalLayout)
+            If Not AssemblePatternWithBHAndLP(oComp, oFootPrintCavInfoColl, strValveList, iTotalLayout) Then Exit Function
             Success = True
             oFootPrintCavInfoColl = Nothing
         Catch ex As Exception

@@ -75,11 +75,10 @@ Partial Public Class frmAssemblyInterface
                 ' Empty entries are skipped and do not update the previous-valve variables, so the
                 ' next valve is mated to the last one actually inserted.
                 If Not lStr = String.Empty Then
-                    ' The text after the first dot is compared case-sensitively with SLDASM, and
-                    ' anything else is opened as a part. Example: "Valve.SLDASM" opens as an
-                    ' assembly, but "Valve.sldasm" opens as a part. A path with no dot throws and
-                    ' is reported by the Catch.
-                    If Split(lStr, ".")(1) = "SLDASM" Then
+                    ' The file's extension is compared with SLDASM ignoring case, and anything
+                    ' else is opened as a part. Example: "Valve.SLDASM" and "Valve.sldasm" open as
+                    ' assemblies, even in a folder whose name holds a dot.
+                    If lStr.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                         oDocSpec = oApp.OpenDoc6(lStr, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", Errors, Warnings)
                     Else
                         oDocSpec = oApp.OpenDoc6(lStr, swconst.swDocumentTypes_e.swDocPART, 0, "", Errors, Warnings)
@@ -97,9 +96,12 @@ Partial Public Class frmAssemblyInterface
                     oCompFirst = oAssDoc.AddComponent4(lStr, "", -1, -1, -1)
 
                     ' The four entities passed here are the component-side references used in the
-                    ' mates below. A False result stops the pattern and leaves later entries
-                    ' uninserted.
-                    If Not GetPlaneAndAxis(oCompFirst, vAxis, vPlane, oAxis1, oPlane1) Then Exit Function
+                    ' mates below. A False result closes the document, stops the pattern and leaves
+                    ' later entries uninserted.
+                    If Not GetPlaneAndAxis(oCompFirst, vAxis, vPlane, oAxis1, oPlane1) Then
+                        oApp.CloseDoc(lStr)
+                        Exit Function
+                    End If
 
                     ' Clears any selection left over from the insertion. The part document is
                     ' closed once its references are taken, and the component remains in the
@@ -107,9 +109,9 @@ Partial Public Class frmAssemblyInterface
                     oAssDoc.ClearSelection2(True)
                     oApp.CloseDoc(lStr)
 
-                    ' Only the first entry is mated to the manifold; later entries are mated to
-                    ' the component inserted before them.
-                    If iCnt = LBound(strValveList) Then
+                    ' Only the first component inserted is mated to the manifold; later entries
+                    ' are mated to the component inserted before them.
+                    If oCompSecond Is Nothing Then
                         If Not vCenter Is Nothing And Not vAxis Is Nothing Then
                             ' Select4 with False replaces the selection and with True appends to
                             ' it, so AddMate3 always receives exactly the pair selected just
@@ -170,9 +172,7 @@ Partial Public Class frmAssemblyInterface
                         End If
                     Else
                         ' For later valves, the previous valve's vPlane entity is mated coincident
-                        ' and anti-aligned with this valve's vAxis. If the first entry was empty,
-                        ' the previous-valve variables are still Nothing, so this valve gets no
-                        ' mates.
+                        ' and anti-aligned with this valve's vAxis.
                         If Not vPlane2 Is Nothing And Not vAxis Is Nothing Then
                             boolstatus = vPlane2.Select4(False, Nothing)
                             boolstatus = vAxis.Select4(True, Nothing)
@@ -297,9 +297,9 @@ Partial Public Class frmAssemblyInterface
                 Exit Function
             End If
 
-            ' Same extension test as in the pattern method: only an exact SLDASM after the first
-            ' dot opens as an assembly.
-            If Split(strValveFile, ".")(1) = "SLDASM" Then
+            ' Same extension test as in the pattern method: only a file ending in SLDASM, in any
+            ' case, opens as an assembly.
+            If strValveFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                 oDocSpec = oApp.OpenDoc6(strValveFile, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", ierror, iwarning)
             Else
                 oDocSpec = oApp.OpenDoc6(strValveFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
@@ -318,7 +318,10 @@ Partial Public Class frmAssemblyInterface
             ' oAxis2 and oCenter2 are the valve's first pair of references, and oAxis3 and
             ' oCenter3 its second. oCenter2 later anchors the coil or override, and oAxis3 later
             ' sets their rotation.
-            If Not GetPlaneAndAxis(oComponent1, oAxis2, oCenter2, oAxis3, oCenter3) Then Exit Function
+            If Not GetPlaneAndAxis(oComponent1, oAxis2, oCenter2, oAxis3, oCenter3) Then
+                oApp.CloseDoc(strValveFile)
+                Exit Function
+            End If
 
             ' The cavity center is mated to the valve's oAxis2, coincident and anti-aligned, which
             ' seats the valve in the cavity.
@@ -356,7 +359,7 @@ Partial Public Class frmAssemblyInterface
             ' The coil is optional: a blank or whitespace-only path skips it, and the override
             ' then sits on the valve. A Nothing path throws at Trim and ends in the Catch.
             If Not strCoilFile.Trim = "" Then
-                If Split(strCoilFile, ".")(1) = "SLDASM" Then
+                If strCoilFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                     oDocSpec = oApp.OpenDoc6(strCoilFile, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", ierror, iwarning)
                 Else
                     oDocSpec = oApp.OpenDoc6(strCoilFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
@@ -372,7 +375,10 @@ Partial Public Class frmAssemblyInterface
 
                 oComponent2A = oAssDoc.AddComponent4(strCoilFile, "", -1, -1, -1)
 
-                If Not GetPlaneAndAxis(oComponent2A, oAxis4, oCenter4, oAxis5, oCenter5) Then Exit Function
+                If Not GetPlaneAndAxis(oComponent2A, oAxis4, oCenter4, oAxis5, oCenter5) Then
+                    oApp.CloseDoc(strCoilFile)
+                    Exit Function
+                End If
 
                 ' The valve's oCenter2 is mated with the coil's oAxis4, coincident and
                 ' anti-aligned, stacking the coil on the valve.
@@ -411,7 +417,7 @@ Partial Public Class frmAssemblyInterface
             ' The override is optional too; a blank path leaves the valve, or valve and coil, as
             ' the final stack.
             If Not strOverrideFile.Trim = "" Then
-                If Split(strOverrideFile, ".")(1) = "SLDASM" Then
+                If strOverrideFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                     oDocSpec = oApp.OpenDoc6(strOverrideFile, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", ierror, iwarning)
                 Else
                     oDocSpec = oApp.OpenDoc6(strOverrideFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
@@ -427,7 +433,10 @@ Partial Public Class frmAssemblyInterface
 
                 ' The override's oAxis1 is mated to the center of the part below it, and oAxis6
                 ' sets its rotation.
-                If Not GetPlaneAndAxis(oComponent2, oAxis1, oSpotCenter, oAxis6, oCenter6) Then Exit Function
+                If Not GetPlaneAndAxis(oComponent2, oAxis1, oSpotCenter, oAxis6, oCenter6) Then
+                    oApp.CloseDoc(strOverrideFile)
+                    Exit Function
+                End If
 
                 ' The override goes on the coil when a coil path was given and on the valve
                 ' otherwise. Both branches add the same pair of mates with different partner
@@ -461,13 +470,12 @@ Partial Public Class frmAssemblyInterface
                         End If
                     End If
                 Else
-                    ' Without a coil, the valve's oCenter2 is the anchor. This is the only
-                    ' AddMate3 call here that passes True for ForPositioningOnly, so it moves the
-                    ' override into place without keeping a mate.
+                    ' Without a coil, the valve's oCenter2 is the anchor, kept as a mate as on
+                    ' the coil.
                     If Not oCenter2 Is Nothing And Not oAxis1 Is Nothing Then
                         boolstatus = oCenter2.Select4(False, vEntity)
                         boolstatus = oAxis1.Select4(True, vEntity)
-                        mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignANTI_ALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, True, ierror)
+                        mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignANTI_ALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, ierror)
                     End If
 
                     ' The override's rotation is taken from the valve's oAxis3, with the same
@@ -564,10 +572,10 @@ Partial Public Class frmAssemblyInterface
             If oCavListColl.Count = 0 Then Exit Function
 
             ' The cavities and loop value go to the pattern method together with the three file
-            ' paths. Its result is not checked, and it reports its own failures to the user.
-            AssemblePatternWithBHAndLP(oComp, oCavListColl, strValveFile, strCoilFile, strOverrideFile, LpVal)
+            ' paths. It reports its own failures to the user, and its False is passed on.
+            If Not AssemblePatternWithBHAndLP(oComp, oCavListColl, strValveFile, strCoilFile, strOverrideFile, LpVal) Then Exit Function
 
-            ' True means the cavity list was built and the pattern call returned.
+            ' True means the cavity list was built and the pattern call returned True.
             AssemblePattern = True
             oCavListColl = Nothing
         Catch ex As Exception

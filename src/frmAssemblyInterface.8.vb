@@ -120,11 +120,10 @@ Partial Public Class frmAssemblyInterface
 				Exit Function
 			End If
 
-			' Chooses the OpenDoc6 document type from the text after the first dot: 2 opens an
-			' assembly and 1 opens a part. For "valve.SLDASM" the split gives "valve" and
-			' "SLDASM", so type 2 is used. The comparison is case-sensitive. A name with no dot
-			' has no element 1, so the exception goes to the Catch.
-			If Split(strValveFile, ".")(1) = "SLDASM" Then
+			' Chooses the OpenDoc6 document type from the file's extension: 2 opens an assembly
+			' and 1 opens a part. "valve.SLDASM" and "valve.sldasm" both use type 2, whatever
+			' dots the folder names hold.
+			If strValveFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
 				oModelDoc = oApp.OpenDoc6(strValveFile, 2, 0, "", nErrors, nWarnings)
 			Else
 				oModelDoc = oApp.OpenDoc6(strValveFile, 1, 0, "", nErrors, nWarnings)
@@ -137,6 +136,7 @@ Partial Public Class frmAssemblyInterface
 			' The component is added at (-1, -1, -1). Only the mates below position it.
 			oValveComp = oAssDoc.AddComponent4(strValveFile, "", -1, -1, -1)
 			If Not GetPlaneAndAxis(oValveComp, oValveFace, oValveCoilFace, oValveAxis1, oValveAxis2) Then
+				oApp.CloseDoc(strValveFile)
 				Exit Function
 			End If
 			oAssDoc.ClearSelection2(True)
@@ -187,13 +187,13 @@ Partial Public Class frmAssemblyInterface
 						ChangeMateForFP(oMate, 0, oLpAxis2, oValveAxis2)
 					End If
 				End If
-				oApp.CloseDoc(strValveFile)
 			End If
+			oApp.CloseDoc(strValveFile)
 
 			' The coil stage is optional. An empty path skips it, and the override then mates to
 			' the valve.
 			If strCoilFile <> "" Then
-				If Split(strCoilFile, ".")(1) = "SLDASM" Then
+				If strCoilFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
 					oModelDoc = oApp.OpenDoc6(strCoilFile, 2, 0, "", nErrors, nWarnings)
 				Else
 					oModelDoc = oApp.OpenDoc6(strCoilFile, 1, 0, "", nErrors, nWarnings)
@@ -207,6 +207,7 @@ Partial Public Class frmAssemblyInterface
 				oAssDoc = oApp.ActivateDoc2(oAssDoc.GetTitle, True, nErrors)
 				oCoilComp = oAssDoc.AddComponent4(strCoilFile, "", -1, -1, -1)
 				If Not GetPlaneAndAxis(oCoilComp, oCoilFace, oCoilOverrideFace, oCoilAxis1, oCoilAxis2) Then
+					oApp.CloseDoc(strCoilFile)
 					Exit Function
 				End If
 
@@ -258,7 +259,7 @@ Partial Public Class frmAssemblyInterface
 			' The override stage is optional, and it runs after the coil stage so the coil
 			' geometry already exists.
 			If strOverrideFile <> "" Then
-				If Split(strOverrideFile, ".")(1) = "SLDASM" Then
+				If strOverrideFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
 					oModelDoc = oApp.OpenDoc6(strOverrideFile, 2, 0, "", nErrors, nWarnings)
 				Else
 					oModelDoc = oApp.OpenDoc6(strOverrideFile, 1, 0, "", nErrors, nWarnings)
@@ -270,6 +271,7 @@ Partial Public Class frmAssemblyInterface
 				oAssDoc = oApp.ActivateDoc2(oAssDoc.GetTitle, True, nErrors)
 				oOverrideComp = oAssDoc.AddComponent4(strOverrideFile, "", -1, -1, -1)
 				If Not GetPlaneAndAxis(oOverrideComp, oOverrideFace, oOverrideTopFace, oOverrideAxis1, oOverrideAxis2) Then
+					oApp.CloseDoc(strOverrideFile)
 					Exit Function
 				End If
 
@@ -380,8 +382,8 @@ Partial Public Class frmAssemblyInterface
 			oOverrideAxis1 = Nothing
 			oOverrideAxis2 = Nothing
 		Catch ex As Exception
-			' Any exception from the CAD calls or from the file-name split ends up here. The
-			' message is shown and the function returns False.
+			' Any exception from the CAD calls ends up here. The message is shown and the
+			' function returns False.
 			MsgBox(Err.Description, MsgBoxStyle.Information, "MDTools 960")
 		End Try
 	End Function

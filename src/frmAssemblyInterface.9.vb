@@ -37,10 +37,9 @@ Partial Public Class frmAssemblyInterface
 
             Dim oCompOcc As Component2
             Dim swModel As ModelDoc2
-            ' Picks the document type from the extension. The text between the first and second
-            ' dot is compared case-sensitively with SLDASM; anything else is opened as a part. A
-            ' name with no dot throws, which the Catch reports.
-            If Split(strValveFile, ".", , CompareMethod.Binary)(1) = "SLDASM" Then
+            ' Picks the document type from the file's extension, compared with SLDASM ignoring
+            ' case; anything else, a name with no extension too, is opened as a part.
+            If strValveFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                 swModel = oApp.OpenDoc6(strValveFile, swDocumentTypes_e.swDocASSEMBLY, 0, "", errors, intWarnings)
             Else
                 swModel = oApp.OpenDoc6(strValveFile, swDocumentTypes_e.swDocPART, 0, "", errors, intWarnings)
@@ -200,7 +199,7 @@ Partial Public Class frmAssemblyInterface
 
             Dim oCompOcc As Component2
             Dim swModel As ModelDoc2
-            If Split(strValveFile, ".", , CompareMethod.Binary)(1) = "SLDASM" Then
+            If strValveFile.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
                 swModel = oApp.OpenDoc6(strValveFile, swDocumentTypes_e.swDocASSEMBLY, 0, "", errors, intWarnings)
             Else
                 swModel = oApp.OpenDoc6(strValveFile, swDocumentTypes_e.swDocPART, 0, "", errors, intWarnings)
@@ -289,19 +288,22 @@ Partial Public Class frmAssemblyInterface
 
     ''' <summary>
     ''' Builds a rotation-only transform that turns oVect1 onto oVect2 about their common normal.
-    ''' Both inputs are normalised first. The axis is their normalised cross product, so the two
-    ''' vectors must not be parallel.
+    ''' Both inputs are normalised first. The axis is their normalised cross product; for parallel
+    ''' or opposite vectors, which have none, an axis square to oVect1 stands in.
     ''' </summary>
     Private Function GetTransformationMatrix(ByVal oVect1 As MathVector, ByVal oVect2 As MathVector) As MathTransform
         Dim swTransMatrix(15) As Double
 
         oVect1 = oVect1.Normalise
         oVect2 = oVect2.Normalise
-        Dim swMathVectNormal As MathVector = oVect1.Cross(oVect2).Normalise
+        Dim swMathVectNormal As MathVector = oVect1.Cross(oVect2)
+        ' Crossing oVect1 with X, or with Y when oVect1 lies near X, gives such an axis.
+        If oUtility.IsTendsToZero(Sqrt(swMathVectNormal.Dot(swMathVectNormal))) Then swMathVectNormal = oVect1.Cross(swMathUtil.CreateVector(If(Abs(oVect1.ArrayData(0)) < 0.7, New Double() {1, 0, 0}, New Double() {0, 1, 0})))
+        swMathVectNormal = swMathVectNormal.Normalise
 
         ' Acos returns 0 to π, so the angle alone cannot tell the turning direction; the 45° probe
-        ' below settles it.
-        Dim angle As Double = Acos(oVect1.Dot(oVect2))
+        ' below settles it. The dot is held to -1 to 1, which rounding can pass, giving NaN.
+        Dim angle As Double = Acos(Max(-1, Min(1, oVect1.Dot(oVect2))))
         Dim tempVector(2) As Double
         Dim tempMathVector As MathVector
         tempMathVector = swMathUtil.CreateVector(tempVector)

@@ -50,6 +50,21 @@ Public Class PublicCallsTests
         Assert.Equal({"OrificeDisc.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a09"}, AutoAssembleTests.Placed(host, doc))
         Assert.NotNull(CType(CType(doc.GetComponents(False), Object())(1), Component2).GetMates())
     End Sub
+
+    <Fact>
+    Public Sub AssembleOrificeTurnsAPlugFacingAgainstItsCavityWithoutMirroringIt()
+        Dim host As New Host("Manifold2")
+        Dim doc As ModelDoc2 = host.Open()
+        Dim form As New frmAssemblyInterface(host.App, doc, "1000")
+        Using boxes As New MessageBoxes()
+            Assert.True(form.AssembleOrifice(Manifold(doc), Cavity(form, doc, "F21"), Path.Combine(host.Folder, "CADModels", "OrificePlug.sldprt"), "", "", False))
+        End Using
+        Dim placed As MathTransform = CType(CType(doc.GetComponents(False), Object())(1), Component2).Transform2
+        Dim turn = Function(v As Double()) CType(host.App.GetMathUtility(), MathUtility).CreateVector(v).MultiplyTransform(placed)
+        ' The plug's bore normal Z is turned onto the port's axis -Z, and X, Y, Z stay right-handed.
+        Assert.Equal({0.0, 0.0, -1.0}, CType(turn({0, 0, 1}).ArrayData, Double()).Select(Function(d) Math.Round(d, 6)))
+        Assert.Equal(1, turn({1, 0, 0}).Cross(turn({0, 1, 0})).Dot(turn({0, 0, 1})), 6)
+    End Sub
     <Fact>
     Public Sub GetCavListReadsEachCavityOrOnlyTheXPorts()
         Dim host As New Host()
