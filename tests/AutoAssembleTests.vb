@@ -33,6 +33,16 @@ Public Class AutoAssembleTests
     End Sub
 
     <Fact>
+    Public Sub ALibraryFolderWhoseNameHoldsADotGivesTheSameParts()
+        Dim host As New Host()
+        Directory.Move(Path.Combine(host.Folder, "CADModels"), Path.Combine(host.Folder, "CAD.Models"))
+        File.WriteAllText(Path.Combine(host.Folder, "ElreZa.ini"), "LibraryPath=PlugLibrary" & vbLf & "AssemblyLibraryPath=CAD.Models")
+        Dim doc As ModelDoc2 = host.Open()
+        Assert.Equal("", RunAuto(host, doc))
+        Assert.Equal(6, Placed(host, doc).Length)
+    End Sub
+
+    <Fact>
     Public Sub AnOrificePlugLinkedBeforeAValveIsPlacedWithItAndInNoLaterCavity()
         Dim host As New Host()
         Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")

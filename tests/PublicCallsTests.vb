@@ -29,8 +29,11 @@ Public Class PublicCallsTests
         Dim doc As ModelDoc2 = host.Open()
         Dim form As New frmAssemblyInterface(host.App, doc, "1000")
         Dim library As String = Path.Combine(host.Folder, "CADModels")
+        ' The valve assembly's extension in lower case, as a user may save it.
+        File.Move(Path.Combine(library, "SolenoidValve.SLDASM"), Path.Combine(library, "Valve.tmp"))
+        File.Move(Path.Combine(library, "Valve.tmp"), Path.Combine(library, "SolenoidValve.sldasm"))
         Using boxes As New MessageBoxes()
-            Assert.True(form.AssembleComponent(Manifold(doc), Cavity(form, doc, "C1"), Path.Combine(library, "SolenoidValve.SLDASM"), Path.Combine(library, "Coil.sldprt"), ""))
+            Assert.True(form.AssembleComponent(Manifold(doc), Cavity(form, doc, "C1"), Path.Combine(library, "SolenoidValve.sldasm"), Path.Combine(library, "Coil.sldprt"), ""))
             Assert.Equal("", boxes.All)
         End Using
         Dim placed = CType(doc.GetComponents(False), Object()).Skip(1).Cast(Of Component2)().ToList()

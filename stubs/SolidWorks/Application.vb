@@ -45,15 +45,22 @@ Namespace SolidWorks.Interop.sldworks
             Return Docs.Values.FirstOrDefault(Function(d) Eq(d.PathName, full) OrElse Eq(d.GetTitle(), name.Trim()))
         End Function
 
+        ''' <summary>Activates and returns the document when it is of the type asked for (1 part, 2 assembly), as SolidWorks opens no part as an assembly or the reverse.</summary>
+        Private Function WhenOfType(d As ModelDoc2Class, type As Integer) As ModelDoc2Class
+            If d Is Nothing OrElse (TypeOf d Is AssemblyDocClass) <> (type = 2) Then Return Nothing
+            Active = d
+            Return d
+        End Function
+
         Public Function OpenDoc6(FileName As String, Type As Integer, Options As Integer, Configuration As String, ByRef Errors As Integer, ByRef Warnings As Integer) As ModelDoc2 Implements SldWorks.OpenDoc6
-            Dim d = Load(FileName, True)
+            Dim d = WhenOfType(Load(FileName, False), Type)
             Errors = If(d Is Nothing, 2, 0)
             Warnings = 0
             Return d
         End Function
 
         Public Function OpenDocSilent(FileName As String, Type As Integer, ByRef Errors As Integer) As ModelDoc2 Implements SldWorks.OpenDocSilent
-            Dim d = Load(FileName, True)
+            Dim d = WhenOfType(Load(FileName, False), Type)
             Errors = If(d Is Nothing, 2, 0)
             Return d
         End Function
