@@ -389,6 +389,7 @@ Partial Public Class frmAssemblyInterface
         End If
 
         'Check how many items are selected from datagridview
+        If datagridCompList.SelectedRows.Count = 0 Then Exit Sub
         bDisplayForm = False
         sSelectedCompID = ""
         SelectedCavType = ""
@@ -411,7 +412,7 @@ Partial Public Class frmAssemblyInterface
             sSelectedCompID = datagridCompList.SelectedRows(0).Cells(0).Value.ToString
             SelectedCavType = datagridCompList.SelectedRows(0).Cells(5).Value.ToString
             Row = 0
-            AffectedRows = ComponentDataTable.Select("ComponentID = '" & sSelectedCompID & "'")
+            AffectedRows = ComponentDataTable.Select("ComponentID = '" & sSelectedCompID.Replace("'", "''") & "'")
             For Each NewRow In AffectedRows
                 dtSelectedFiles.Rows.Add()
                 dtSelectedFiles.Rows(Row).Item(0) = NewRow.Item(0).ToString
@@ -448,7 +449,7 @@ Partial Public Class frmAssemblyInterface
                 'Open this part file and assemble it 
                 'One selection dosen't mean one part only 
                 'Get all the row index for the selcted part file
-                AffectedRows = ComponentDataTable.Select("ComponentID = '" & sSelectedCompID & "'")
+                AffectedRows = ComponentDataTable.Select("ComponentID = '" & sSelectedCompID.Replace("'", "''") & "'")
                 For Each NewRow In AffectedRows
                     ComponentDataTable.Rows.Remove(NewRow)
                 Next
@@ -551,7 +552,7 @@ Partial Public Class frmAssemblyInterface
         detectedIndex = datagridPartList.SelectedRows(0).Index - 1
         ' The table row is found by ComponentID and PartFile, and the first match is taken. The
         ' swap relies on that row being adjacent in ComponentDataTable to the selected one.
-        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(detectedIndex).Cells(0).Value & "' and PartFile = '" & datagridPartList.Rows(detectedIndex).Cells(1).Value & "'")
+        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(detectedIndex).Cells(0).Value.ToString.Replace("'", "''") & "' and PartFile = '" & datagridPartList.Rows(detectedIndex).Cells(1).Value.ToString.Replace("'", "''") & "'")
         ' A fresh row is built from the ItemArray before removal and inserted one index later.
         ' Example: [A:p1, A:p2] with p2 selected finds p1 at 0 and ends as [A:p2, A:p1].
         newRowData = ComponentDataTable.NewRow()
@@ -610,7 +611,7 @@ Partial Public Class frmAssemblyInterface
         ' Moving down removes the selected row itself and inserts its copy one index later in the
         ' table.
         detectedIndex = datagridPartList.SelectedRows(0).Index
-        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(detectedIndex).Cells(0).Value & "' and PartFile = '" & datagridPartList.Rows(detectedIndex).Cells(1).Value & "'")
+        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(detectedIndex).Cells(0).Value.ToString.Replace("'", "''") & "' and PartFile = '" & datagridPartList.Rows(detectedIndex).Cells(1).Value.ToString.Replace("'", "''") & "'")
         ' The grid index the row moves to is computed before the table changes and is used
         ' afterwards to select it.
         selectedRowIndex = datagridPartList.SelectedRows(0).Index + 1
@@ -668,7 +669,7 @@ Partial Public Class frmAssemblyInterface
         End Try
         selectedRowIndex = datagridPartList.SelectedRows(0).Index
         ' Only the first table row matching this component ID and part file is removed.
-        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(selectedRowIndex).Cells(0).Value & "' and PartFile = '" & datagridPartList.Rows(selectedRowIndex).Cells(1).Value & "'")
+        SelectedRows = ComponentDataTable.Select("ComponentID = '" & datagridPartList.Rows(selectedRowIndex).Cells(0).Value.ToString.Replace("'", "''") & "' and PartFile = '" & datagridPartList.Rows(selectedRowIndex).Cells(1).Value.ToString.Replace("'", "''") & "'")
         detectedIndex = ComponentDataTable.Rows.IndexOf(SelectedRows(0))
         ComponentDataTable.Rows.RemoveAt(detectedIndex)
         ' After removing the last row, the selection steps back one. Example: with 3 rows,

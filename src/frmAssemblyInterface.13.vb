@@ -42,7 +42,7 @@ Partial Public Class frmAssemblyInterface
                 SelectedComponents.Add(oCompRow.Cells(0).Value.ToString, oCompRow.Cells(0).Value.ToString)
                 ' Builds a quoted list for the In filter, for example 'A', 'B', with a trailing
                 ' comma and space that is cut off below.
-                CompIDString = CompIDString & "'" & oCompRow.Cells(0).Value.ToString & "'" & ", "
+                CompIDString = CompIDString & "'" & oCompRow.Cells(0).Value.ToString.Replace("'", "''") & "'" & ", "
                 ' In show-all mode the part grid is not narrowed to the selection, so the matching
                 ' part rows are selected in it instead.
                 If ChkShowAll.Checked Then
@@ -90,8 +90,8 @@ Partial Public Class frmAssemblyInterface
                 End If
             Else
                 ' Outside show-all mode only rows for the selected component IDs that have a
-                ' non-empty PartFile are shown.
-                ComponentDataTable.DefaultView.RowFilter = "ComponentID In (" & CompIDString & ") And PartFile<>''"
+                ' non-empty PartFile are shown; with every selected row hidden, none is.
+                ComponentDataTable.DefaultView.RowFilter = "ComponentID In (" & If(CompIDString = "", "''", CompIDString) & ") And PartFile<>''"
             End If
 
             Dim dv As DataView = ComponentDataTable.DefaultView
@@ -285,6 +285,14 @@ Partial Public Class frmAssemblyInterface
             ' A new drop-down is built on every click, but it reuses the same menu item objects,
             ' so their checked states carry over between openings.
             CustomMenu = New System.Windows.Forms.ToolStripDropDownMenu
+            ' Once closed, the drop-down hands its items back and is disposed, so each click's menu
+            ' releases its window handle.
+            AddHandler CustomMenu.Closed, Sub(menu As Object, args As ToolStripDropDownClosedEventArgs)
+                                              menu.BeginInvoke(New MethodInvoker(Sub()
+                                                                                     menu.Items.Clear()
+                                                                                     menu.Dispose()
+                                                                                 End Sub))
+                                          End Sub
 
             CustomMenu.Items.Add(oMenuItemAll)
             CustomMenu.Items.Add(oMenuItemFP)
@@ -350,13 +358,12 @@ Partial Public Class frmAssemblyInterface
         Dim PartFileName As String
         Dim oAssembledComponent As Global_Renamed.AssembledComponent
 
+        ' The selection is cleared once, so the matches of every clicked row stay selected.
+        oAssDoc.ClearSelection2(True)
         For Each oCavityRow In datagridPartList.SelectedRows
             ComponenetID = oCavityRow.Cells(0).Value.ToString
             PartFileName = oCavityRow.Cells(1).Value.ToString
             If AssembledCompColl.Contains(ComponenetID) Then
-                ' The selection is cleared for each row whose ID is found, so only that row's
-                ' matches are selected after it.
-                oAssDoc.ClearSelection2(True)
                 oAssembledComponent = CType(AssembledCompColl.Item(ComponenetID), Global_Renamed.AssembledComponent)
                 For CompFileNameCount As Integer = 0 To oAssembledComponent.PartFiles.Count - 1
                     If Not oAssembledComponent.PartFiles(CompFileNameCount).CurComponent Is Nothing Then

@@ -85,8 +85,8 @@ Partial Public Class frmAssemblyInterface
                 End If
             Next
             ' Components exist but none was recognised as a manifold, so one is placed and the
-            ' search is repeated once. If placing fails or the assembly is still empty, the form
-            ' closes.
+            ' search is repeated once. If placing fails, the assembly is still empty or no manifold
+            ' is recognised, the form closes.
             If IsNothing(oManifoldComp) Then
                 Dim blnResult As Boolean = PlaceManifoldInAssembly(oAssDoc)
                 If blnResult = False Then
@@ -109,6 +109,10 @@ Partial Public Class frmAssemblyInterface
                         Exit For
                     End If
                 Next
+                If IsNothing(oManifoldComp) Then
+                    Me.Close()
+                    Exit Sub
+                End If
             End If
             oModeldoc = oManifoldComp.GetModelDoc
 
@@ -385,8 +389,8 @@ Partial Public Class frmAssemblyInterface
                                                     ComponentDataTable.Rows(LastIndex).Item(0) = oCavInfoList.Item(I).CompID
                                                     ComponentDataTable.Rows(LastIndex).Item(1) = strPartName
                                                     ComponentDataTable.Rows(LastIndex).Item(2) = GlobalPath
-                                                    ' Fallback rows leave the orifice type column empty.
                                                     ComponentDataTable.Rows(LastIndex).Item(3) = opRowItems(4)
+                                                    ComponentDataTable.Rows(LastIndex).Item(4) = opRowItems(5)
                                                     opRowItems(3) = True
                                                     LastIndex += 1
                                                     strPartName = Nothing

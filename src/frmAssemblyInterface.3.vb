@@ -104,6 +104,7 @@ Partial Public Class frmAssemblyInterface
                                     ComponentDataTable.Rows(numrows)(1) = fileName
                                     ComponentDataTable.Rows(numrows)(2) = GlobalPath
                                     ComponentDataTable.Rows(numrows)(3) = rowItems(4)
+                                    ComponentDataTable.Rows(numrows)(4) = rowItems(5)
                                     rowItems(3) = True
                                     numrows += 1
                                     fileName = Nothing
@@ -255,10 +256,10 @@ Partial Public Class frmAssemblyInterface
 
     ''' <summary>
     ''' Parses the schematic XML stored on the manifold model and builds ComponentDataTableHI with
-    ''' one row per linked CAD file and one per accessory. Returns True only when at least one row
-    ''' was added; any exception returns False. An XML string that cannot be parsed exits the Try
-    ''' before the table is rebuilt, so the earlier table stays, and the function ends with its
-    ''' default False.
+    ''' one row per linked CAD file and one per accessory that has a CAD file. Returns True only
+    ''' when at least one row was added; any exception returns False. An XML string that cannot be
+    ''' parsed exits the Try before the table is rebuilt, so the earlier table stays, and the
+    ''' function ends with its default False.
     ''' </summary>
     Private Function PopulatePartModelLinkedCADFilesData() As Boolean
         Try
@@ -322,6 +323,7 @@ Partial Public Class frmAssemblyInterface
                                 Dim oAccData As VESTManifold960.Cavity.ModelData = colAccessories(i).ModelData
                                 'Find out if there are ay valve files attached to this flange
                                 Dim valveList = oAccData.LinkedCADFiles
+                                If valveList Is Nothing OrElse valveList.Count = 0 Then Continue For
                                 ComponentDataTableHI.Rows.Add()
                                 ComponentDataTableHI.Rows(valveCount)(0) = oCavityHI.ComponentID
                                 ComponentDataTableHI.Rows(valveCount)(1) = valveList.item(1).FileName

@@ -183,7 +183,10 @@ Partial Public Class frmAssemblyInterface
                 End If
             Next
         Catch ex As Exception
-
+            ' A failure ends the check early: it is reported as an invalid model, so continuing makes
+            ' the passes below revalidate each model.
+            bInvalidCADModel = True
+            sMsg &= ex.Message & vbCrLf
         End Try
         ' bNotAssembled records that the user chose to continue despite warnings; the later passes
         ' then revalidate each model and skip the ones that fail.
@@ -292,7 +295,7 @@ Partial Public Class frmAssemblyInterface
                                 ' so the view stays frozen throughout placement.
                                 oAssDoc.ActiveView.EnableGraphicsUpdate = False
                                 If IsCADModelOrifice(oApp, oAssDoc, aCurrentrow(2).ToString, bCADResult, True) = True Then
-                                    If CompRow.Cells(5).Value <> Global_Renamed.CavityTypeOrifice.CVExPortsWithOutOrifice Then
+                                    If CompRow.Cells(5).Value.ToString = "" OrElse CompRow.Cells(5).Value <> Global_Renamed.CavityTypeOrifice.CVExPortsWithOutOrifice Then
                                         AssembleOrifice(oManifoldComp, oCAVinfo, aCurrentrow(2).ToString, "", "", bCADResult)
                                     Else
                                         If bCADResult = True Then
@@ -443,7 +446,8 @@ Partial Public Class frmAssemblyInterface
                         End If
                     End If
                 Catch ex As Exception
-
+                    ' A failed row's collected models are dropped, so the next row does not place them.
+                    aCompFiles = Nothing
                 End Try
             Next
         Catch ex As Exception

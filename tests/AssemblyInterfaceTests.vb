@@ -34,6 +34,15 @@ Public Class AssemblyInterfaceTests
                 Assert.Equal({"X1", "X2"}, Column(cavities, 0).Take(2).OrderBy(Function(s) s).ToArray())
                 Assert.Equal(expected, Column(cavities, 0).Skip(2).ToArray())
             Next
+            ' Without Show All, a selection left with only a hidden row (C1, once cartridge valves are
+            ' hidden) lists no parts.
+            Host.Find(Of CheckBox)(form, "ChkShowAll").Checked = False
+            cavities.ClearSelection()
+            PickerTests.Row(form, "C1").Selected = True
+            PickerTests.Row(form, "X2").Selected = True
+            GetType(frmAssemblyInterface).GetField("_oMenuItemCV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form).PerformClick()
+            PickerTests.Row(form, "X2").Selected = False
+            Assert.Empty(parts.Rows)
             form.cmdCancel.PerformClick()
             host.WaitForForms()
         End Using
@@ -70,6 +79,12 @@ Public Class AssemblyInterfaceTests
     <Fact>
     Public Sub AutomaticModeAssemblesTheStoredSchematicAndCloses()
         Dim host As New Host()
+        ' C1 also has an accessory without a CAD file, which adds nothing.
+        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
+        Dim xml As XDocument = XDocument.Load(part)
+        Dim data As XElement = xml.Descendants("Parameter").Single(Function(p) p.@name = "ManifoldData")
+        data.@value = data.@value.Replace("</Accessory>", "</Accessory><Accessory/>")
+        xml.Save(part)
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
             Dim form As New frmAssemblyInterface(host.App, doc, "1000")
