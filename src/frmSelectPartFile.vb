@@ -231,7 +231,7 @@ Public Class frmSelectPartFile
             ' Full path is the tree prefix, the node path and the file name, for example "C:\Lib"
             ' & "\" & "Models\Sub" & "\" & "a.sldprt"; with an empty prefix the node path is the
             ' whole folder.
-            FullFilePath = IIf(TreeViewLibraryPath <> "", TreeViewLibraryPath & "\", "") & TreeView1.SelectedNode.FullPath & "\" & lstFiles.Text
+            FullFilePath = NodeFolderPath(TreeView1.SelectedNode) & "\" & lstFiles.Text
             grpPreView.Text = resManager.GetString("Preview") & " : " & lstFiles.Text
             ShowPreviewWinAPI(FullFilePath, Me.PictureBox1)
         End If
@@ -485,19 +485,22 @@ Public Class frmSelectPartFile
     End Sub
 
     ''' <summary>
+    ''' The folder a tree node stands for: the tree prefix plus the node path, matching the split
+    ''' made in PopulateTreeView, or the node path alone when the prefix is empty (the root label is
+    ''' then the whole library path).
+    ''' </summary>
+    Private Function NodeFolderPath(ByVal Node As TreeNode) As String
+        Return IIf(TreeViewLibraryPath <> "", TreeViewLibraryPath & "\", "") & Node.FullPath
+    End Function
+
+    ''' <summary>
     ''' Runs for both the AfterSelect and NodeMouseClick events, so one mouse click on a new node
     ''' can pass through twice.
     ''' </summary>
     Private Sub GetFilesOfSelectedTreeNodeFolder(ByVal Node As TreeNode)
         'Also Populate the Files that exists in that folder
         '--------------------------------------------------
-        If TreeViewLibraryPath <> "" Then
-            ' The folder is rebuilt from the tree prefix plus the node path, matching the split
-            ' made in PopulateTreeView.
-            PopulateFileList(TreeViewLibraryPath & "\" & Node.FullPath)
-        Else
-            PopulateFileList(Node.FullPath)
-        End If
+        PopulateFileList(NodeFolderPath(Node))
         '--------------------------------------------------
         If Not LastSelectedNode Is Nothing Then
             ' Moving to a different folder forgets the remembered file. Returning to the same node
@@ -521,7 +524,7 @@ Public Class frmSelectPartFile
         If SSTab1.SelectedIndex = 0 Then
             ' Folders tab: the path comes from the selected node and the file highlighted in
             ' lstFiles. With no file highlighted FileName stays empty and nothing is added.
-            Global_Renamed.strSelectedFile = IIf(Me.TreeViewLibraryPath <> "", Me.TreeViewLibraryPath & "\", "") & Me.TreeView1.SelectedNode.FullPath & "\" & Me.lstFiles.Text
+            Global_Renamed.strSelectedFile = NodeFolderPath(Me.TreeView1.SelectedNode) & "\" & Me.lstFiles.Text
             FileName = Me.lstFiles.Text
         ElseIf ListFolder.Items.Count > 0 Then
             If ListFolder.FocusedItem IsNot Nothing Then

@@ -174,6 +174,14 @@ Public Class frmSelectPartFileOld
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The folder a node stands for: the prefix kept in a root's Tag, a "\" and the node's FullPath,
+    ''' or FullPath alone when the prefix is empty (the root label is then the whole library path).
+    ''' </summary>
+    Private Function NodeFolderPath(ByVal Prefix As String, ByVal Node As TreeNode) As String
+        Return IIf(Prefix <> "", Prefix & "\", "") & Node.FullPath
+    End Function
+
     Private Sub TreeView1_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
 
         Dim oThisNode As System.Windows.Forms.TreeNode
@@ -184,11 +192,11 @@ Public Class frmSelectPartFileOld
             ' Root nodes keep the parent of the library folder in Tag, and FullPath starts with
             ' the root label, so for "C:\Lib\Molds" the root resolves to "C:\Lib" & "\" & "Molds".
             ' An empty Tag means the root label is the whole library path.
-            PopulateFileList(IIf(oThisNode.Tag <> "", oThisNode.Tag & "\", "") & oThisNode.FullPath)
+            PopulateFileList(NodeFolderPath(oThisNode.Tag, oThisNode))
         Else
             ' For a direct child "Core" of that root, Parent.Tag is "C:\Lib" and FullPath is
             ' "Molds\Core", which gives "C:\Lib\Molds\Core".
-            PopulateFileList(IIf(oThisNode.Parent.Tag <> "", oThisNode.Parent.Tag & "\", "") & oThisNode.FullPath)
+            PopulateFileList(NodeFolderPath(oThisNode.Parent.Tag, oThisNode))
         End If
         oThisNode = Nothing
 
@@ -373,9 +381,9 @@ Public Class frmSelectPartFileOld
                 If (selectedPath.Parent Is Nothing) Then
                     ' The path is rebuilt the same way as in the node click handler, so the file
                     ' name is added to the folder path whose files are showing in lstFiles.
-                    strSelectedFile = IIf(selectedPath.Tag <> "", selectedPath.Tag & "\", "") & selectedPath.FullPath & "\" & strFilename
+                    strSelectedFile = NodeFolderPath(selectedPath.Tag, selectedPath) & "\" & strFilename
                 Else
-                    strSelectedFile = IIf(selectedPath.Parent.Tag <> "", selectedPath.Parent.Tag & "\", "") & selectedPath.FullPath & "\" & strFilename
+                    strSelectedFile = NodeFolderPath(selectedPath.Parent.Tag, selectedPath) & "\" & strFilename
                 End If
                 Me.Close()
                 Exit Sub
