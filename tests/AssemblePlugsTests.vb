@@ -62,22 +62,18 @@ Public Class AssemblePlugsBranchTests
     <Fact>
     Public Sub AManifoldWithoutXPortsIsReported()
         Dim host As New Host()
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        xml.Descendants("Parameter").Where(Function(p) p.@name = "Free6").Remove()
-        xml.Save(part)
+        host.EditManifold(Sub(xml) xml.Descendants("Parameter").Where(Function(p) p.@name = "Free6").Remove())
         Assert.Contains("X-port", RunPlugs(host, host.Open()), StringComparison.OrdinalIgnoreCase)
     End Sub
 
     <Fact>
     Public Sub AFootprintXPortWhoseIdHoldsCapitalsGetsItsPlug()
         Dim host As New Host()
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        Dim x1 As XElement = xml.Descendants("Attribute").First(Function(a) a.Elements().Any(Function(p) p.@value = "X1"))
-        x1.Elements().Single(Function(p) p.@name = "CavityType").@value = "DH"
-        x1.Add(<Parameter name="IsFootPrint" type="string" value="True"/>, <Parameter name="FootPrintID" type="string" value="FP1"/>)
-        xml.Save(part)
+        host.EditManifold(Sub(xml)
+                              Dim x1 As XElement = xml.Descendants("Attribute").First(Function(a) a.Elements().Any(Function(p) p.@value = "X1"))
+                              x1.Elements().Single(Function(p) p.@name = "CavityType").@value = "DH"
+                              x1.Add(<Parameter name="IsFootPrint" type="string" value="True"/>, <Parameter name="FootPrintID" type="string" value="FP1"/>)
+                          End Sub)
         Dim doc As ModelDoc2 = host.Open()
         RunPlugs(host, doc)
         Assert.Contains(CType(doc.GetComponents(False), Object()).Cast(Of Component2)(), Function(c) c.GetPathName().EndsWith("XPlug10.sldprt"))

@@ -80,11 +80,7 @@ Public Class AssemblyInterfaceTests
     Public Sub AutomaticModeAssemblesTheStoredSchematicAndCloses()
         Dim host As New Host()
         ' C1 also has an accessory without a CAD file, which adds nothing.
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        Dim data As XElement = xml.Descendants("Parameter").Single(Function(p) p.@name = "ManifoldData")
-        data.@value = data.@value.Replace("</Accessory>", "</Accessory><Accessory/>")
-        xml.Save(part)
+        host.EditSchematic("</Accessory>", "</Accessory><Accessory/>")
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
             Dim form As New frmAssemblyInterface(host.App, doc, "1000")

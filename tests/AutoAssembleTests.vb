@@ -45,11 +45,7 @@ Public Class AutoAssembleTests
     <Fact>
     Public Sub AnOrificePlugLinkedBeforeAValveIsPlacedWithItAndInNoLaterCavity()
         Dim host As New Host()
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        Dim data As XElement = xml.Descendants("Parameter").Single(Function(p) p.@name = "ManifoldData")
-        data.@value = data.@value.Replace("<LinkedCADFile FileName=""SolenoidValve", "<LinkedCADFile FileName=""OrificePlug.sldprt"" FolderPath=""C:\Models""/><LinkedCADFile FileName=""SolenoidValve")
-        xml.Save(part)
+        host.EditSchematic("<LinkedCADFile FileName=""SolenoidValve", "<LinkedCADFile FileName=""OrificePlug.sldprt"" FolderPath=""C:\Models""/><LinkedCADFile FileName=""SolenoidValve")
         Dim doc As ModelDoc2 = host.Open()
         Assert.Equal("", RunAuto(host, doc))
         Assert.Equal({"DirectionalValve.sldprt -> 5b0d2a8e-6f1c-4e3a-9d7b-1a2c3e4f5a06",
@@ -69,10 +65,7 @@ Public Class AutoAssembleTests
     <Fact>
     Public Sub AManifoldWithoutStoredSchematicIsReported()
         Dim host As New Host()
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        xml.Descendants("Feature").Single(Function(f) f.@name = "VESTSchematicData").Remove()
-        xml.Save(part)
+        host.EditManifold(Sub(xml) xml.Descendants("Feature").Single(Function(f) f.@name = "VESTSchematicData").Remove())
         Dim doc As ModelDoc2 = host.Open()
         Assert.Contains("schematic", RunAuto(host, doc), StringComparison.OrdinalIgnoreCase)
         Assert.Empty(Placed(host, doc))

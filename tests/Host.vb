@@ -23,6 +23,22 @@ Public Class Host
         Return App.OpenDoc6(Path.Combine(Folder, Sample, file), 2, 0, "", errors, warnings)
     End Function
 
+    ''' <summary>Edits the scratch copy of the sample's manifold part before a test opens it.</summary>
+    Public Sub EditManifold(ByVal edit As Action(Of XDocument))
+        Dim part As String = Path.Combine(Folder, Sample, Sample & ".sldprt")
+        Dim xml As XDocument = XDocument.Load(part)
+        edit(xml)
+        xml.Save(part)
+    End Sub
+
+    ''' <summary>Replaces a text in the schematic the manifold part stores (its ManifoldData).</summary>
+    Public Sub EditSchematic(ByVal text As String, ByVal replacement As String)
+        EditManifold(Sub(xml)
+                         Dim data As XElement = xml.Descendants("Parameter").Single(Function(p) p.@name = "ManifoldData")
+                         data.@value = data.@value.Replace(text, replacement)
+                     End Sub)
+    End Sub
+
     ''' <summary>Pumps messages until no form of ElreZa is visible (or the time runs out).</summary>
     Public Sub WaitForForms(Optional ByVal seconds As Integer = 60)
         Dim until As Date = Date.Now.AddSeconds(seconds)

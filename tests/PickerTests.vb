@@ -179,10 +179,7 @@ Public Class PickerTests
     <Fact>
     Public Sub AnUnmergedOrificeTakesOnlyOneCADModel()
         Dim host As New Host()
-        Dim part As String = Path.Combine(host.Folder, "Manifold", "Manifold.sldprt")
-        Dim xml As XDocument = XDocument.Load(part)
-        xml.Descendants("Parameter").Single(Function(p) p.@name = "ComponentID" And p.@value = "P1").AddAfterSelf(<Parameter name="Free1" type="string" value="1"/>)
-        xml.Save(part)
+        host.EditManifold(Sub(xml) xml.Descendants("Parameter").Single(Function(p) p.@name = "ComponentID" And p.@value = "P1").AddAfterSelf(<Parameter name="Free1" type="string" value="1"/>))
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
             Dim form As frmAssemblyInterface = host.OpenInterface(doc)
