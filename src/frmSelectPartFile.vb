@@ -524,14 +524,14 @@ Public Class frmSelectPartFile
         If SSTab1.SelectedIndex = 0 Then
             ' Folders tab: the path comes from the selected node and the file highlighted in
             ' lstFiles. With no file highlighted FileName stays empty and nothing is added.
-            Global_Renamed.strSelectedFile = NodeFolderPath(Me.TreeView1.SelectedNode) & "\" & Me.lstFiles.Text
+            Globals.strSelectedFile = NodeFolderPath(Me.TreeView1.SelectedNode) & "\" & Me.lstFiles.Text
             FileName = Me.lstFiles.Text
         ElseIf ListFolder.Items.Count > 0 Then
             If ListFolder.FocusedItem IsNot Nothing Then
-                Global_Renamed.strSelectedFile = ListFolder.FocusedItem.SubItems(1).Text
+                Globals.strSelectedFile = ListFolder.FocusedItem.SubItems(1).Text
                 ' Search tab: the name is the last path segment, so "C:\Lib\Sub\a.sldprt" gives
                 ' "a.sldprt".
-                FileChunks = Global_Renamed.strSelectedFile.Split("\"c, "/"c)
+                FileChunks = Globals.strSelectedFile.Split("\"c, "/"c)
                 FileName = FileChunks(FileChunks.Length - 1)
             End If
 
@@ -539,7 +539,7 @@ Public Class frmSelectPartFile
 
         LstCompSelectedFiles.SelectedIndices.Clear()
         'Cannot add more than 1 cad model for unmerged orifices
-        If SelectedCavityType = CInt(Global_Renamed.CavityTypeOrifice.UnMergedOrifice).ToString And LstCompSelectedFiles.Items.Count > 0 Then
+        If SelectedCavityType = CInt(Globals.CavityTypeOrifice.UnMergedOrifice).ToString And LstCompSelectedFiles.Items.Count > 0 Then
             MsgBox(resManager.GetString("YouCanntAddMoreThan1CadModelForUnmergedOrifice"))
             Exit Sub
         End If
@@ -547,7 +547,7 @@ Public Class frmSelectPartFile
         If FileName <> "" Then
             Me.LstCompSelectedFiles.Items.Add(FileName)
             ' The full path rides in the Tag, which cmdOK writes to PartFilePath.
-            Me.LstCompSelectedFiles.Items(Me.LstCompSelectedFiles.Items.Count - 1).Tag = Global_Renamed.strSelectedFile
+            Me.LstCompSelectedFiles.Items(Me.LstCompSelectedFiles.Items.Count - 1).Tag = Globals.strSelectedFile
             'Make the newly added item selected
             Me.LstCompSelectedFiles.SelectedIndices.Add(Me.LstCompSelectedFiles.Items.Count - 1)
             ' Selecting and focusing the new last item makes Delete and the arrows act on it.

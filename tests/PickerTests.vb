@@ -60,7 +60,7 @@ Public Class PickerTests
 
     ''' <summary>Opens the old picker on the library as the Assembly interface does, lets drive work it and returns strSelectedFile.</summary>
     Private Shared Function OldPicker(ByVal library As String, ByVal drive As Action(Of frmSelectPartFileOld)) As String
-        Dim selected As Reflection.FieldInfo = GetType(CAssemble).Assembly.GetType("ElreZa.Global_Renamed").GetField("strSelectedFile")
+        Dim selected As Reflection.FieldInfo = GetType(CAssemble).Assembly.GetType("ElreZa.Globals").GetField("strSelectedFile")
         selected.SetValue(Nothing, "")
         WhenShown(drive)
         Using boxes As New MessageBoxes()

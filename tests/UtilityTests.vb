@@ -14,7 +14,7 @@ Public Class UtilityTests
 
     <Fact>
     Public Sub BothOrificePartsOfAFootprintGroupMoveToItsPortGroup()
-        Dim g As Type = GetType(CAssemble).Assembly.GetType("ElreZa.Global_Renamed")
+        Dim g As Type = GetType(CAssemble).Assembly.GetType("ElreZa.Globals")
         Dim parts As Object = Activator.CreateInstance(GetType(List(Of )).MakeGenericType(g.GetNestedType("PartFile")))
         For Each kind As Integer In {0, 1} ' orifice plug, orifice disc
             Dim part As Object = Activator.CreateInstance(g.GetNestedType("PartFile"))

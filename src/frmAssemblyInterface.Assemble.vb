@@ -295,7 +295,7 @@ Partial Public Class frmAssemblyInterface
                                 ' so the view stays frozen throughout placement.
                                 oAssDoc.ActiveView.EnableGraphicsUpdate = False
                                 If IsCADModelOrifice(oApp, oAssDoc, aCurrentrow(2).ToString, bCADResult, True) = True Then
-                                    If CompRow.Cells(5).Value.ToString = "" OrElse CompRow.Cells(5).Value <> Global_Renamed.CavityTypeOrifice.CVExPortsWithOutOrifice Then
+                                    If CompRow.Cells(5).Value.ToString = "" OrElse CompRow.Cells(5).Value <> Globals.CavityTypeOrifice.CVExPortsWithOutOrifice Then
                                         AssembleOrifice(oManifoldComp, oCAVinfo, aCurrentrow(2).ToString, "", "", bCADResult)
                                     Else
                                         If bCADResult = True Then
@@ -364,7 +364,7 @@ Partial Public Class frmAssemblyInterface
                                             End Try
                                             Continue For
 
-                                        ElseIf CompRow.Cells(5).Value = Global_Renamed.CavityTypeOrifice.CVExPortsWithOutOrifice Then
+                                        ElseIf CompRow.Cells(5).Value = Globals.CavityTypeOrifice.CVExPortsWithOutOrifice Then
                                             If bNotAssembled = True Then
                                                 If ValidateOrificeCADModel(oApp, oAssDoc, CompRow.Cells(5).Value, aCurrentrow(2).ToString, True, False) = False Then
                                                     Try
@@ -411,7 +411,7 @@ Partial Public Class frmAssemblyInterface
                                         End If
                                         aCompFiles(iCount) = aCurrentrow(2).ToString
                                         iCount += 1
-                                    ElseIf CompRow.Cells(5).Value <> Global_Renamed.CavityTypeOrifice.UnMergedOrifice Then
+                                    ElseIf CompRow.Cells(5).Value <> Globals.CavityTypeOrifice.UnMergedOrifice Then
                                         If aCompFiles Is Nothing Then
                                             ReDim Preserve aCompFiles(0)
                                         Else

@@ -14,7 +14,7 @@ Imports System.Math
 ''' cavity type. Commands are gated by an access code or a lock check. Small helpers parse
 ''' fractional sizes, compare values within tolerances and pad text columns with tabs.
 ''' </summary>
-Module Global_Renamed
+Module Globals
 
     Public formLoaded As Boolean = False
     ''' <summary>
@@ -305,7 +305,7 @@ Module Global_Renamed
                         Try
                             ' The component's model is classified by its orifice marker. If that
                             ' check throws, the part is treated as OtherType.
-                            If Global_Renamed.CheckComponentIsOrifice(oCec.GetModelDoc2(), bIsDisc) Then
+                            If Globals.CheckComponentIsOrifice(oCec.GetModelDoc2(), bIsDisc) Then
                                 If (bIsDisc) Then
                                     CurPartFile.PartFileType = AssembleFileType.OrificeDisc
                                 Else
@@ -1094,24 +1094,24 @@ Module Global_Renamed
     Private Const IsTendsToZeroConst As Double = 0.000002
     Private Const IsTendsToZeroConstForCavityEdge As Double = 0.000041
     Private Const IsTendsToZeroConstForOrifice As Double = 0.00012
-    Public Function IsTendsToZero(ByVal val_Renamed As Double) As Boolean
-        If Math.Abs(val_Renamed) < IsTendsToZeroConst Then
+    Public Function IsTendsToZero(ByVal value As Double) As Boolean
+        If Math.Abs(value) < IsTendsToZeroConst Then
             Return True
         Else
             Return False
         End If
     End Function
 
-    Public Function IsTendsToZeroForCavityEdge(ByVal val_Renamed As Double) As Boolean
-        If Math.Abs(val_Renamed) < IsTendsToZeroConstForCavityEdge Then
+    Public Function IsTendsToZeroForCavityEdge(ByVal value As Double) As Boolean
+        If Math.Abs(value) < IsTendsToZeroConstForCavityEdge Then
             Return True
         Else
             Return False
         End If
     End Function
 
-    Public Function IsTendsToZeroForOrifice(ByVal val_Renamed As Double) As Boolean
-        If Math.Abs(val_Renamed) < IsTendsToZeroConstForOrifice Then
+    Public Function IsTendsToZeroForOrifice(ByVal value As Double) As Boolean
+        If Math.Abs(value) < IsTendsToZeroConstForOrifice Then
             Return True
         Else
             Return False
@@ -1200,7 +1200,7 @@ Module Global_Renamed
                 End If
                 If Not (compModel Is Nothing) Then
 
-                    If Global_Renamed.CheckComponentIsOrifice(compModel, bIsOrificeDisc) Then
+                    If Globals.CheckComponentIsOrifice(compModel, bIsOrificeDisc) Then
                         If (bIsOrificeDisc) Then
                             ComponentType = AssembleFileType.OrificeDisc
                         Else
@@ -1267,7 +1267,7 @@ Module Global_Renamed
 
                 End If
                 If Not (compModel Is Nothing) Then
-                    If Global_Renamed.CheckComponentIsOrifice(compModel, bIsOrificeDisc) Then
+                    If Globals.CheckComponentIsOrifice(compModel, bIsOrificeDisc) Then
                         If (bIsOrificeDisc) Then
                             ComponentType = AssembleFileType.OrificeDisc
                         Else

@@ -356,7 +356,7 @@ Partial Public Class frmAssemblyInterface
         Dim oCavityRow As DataGridViewRow
         Dim ComponenetID As String
         Dim PartFileName As String
-        Dim oAssembledComponent As Global_Renamed.AssembledComponent
+        Dim oAssembledComponent As Globals.AssembledComponent
 
         ' The selection is cleared once, so the matches of every clicked row stay selected.
         oAssDoc.ClearSelection2(True)
@@ -364,7 +364,7 @@ Partial Public Class frmAssemblyInterface
             ComponenetID = oCavityRow.Cells(0).Value.ToString
             PartFileName = oCavityRow.Cells(1).Value.ToString
             If AssembledCompColl.Contains(ComponenetID) Then
-                oAssembledComponent = CType(AssembledCompColl.Item(ComponenetID), Global_Renamed.AssembledComponent)
+                oAssembledComponent = CType(AssembledCompColl.Item(ComponenetID), Globals.AssembledComponent)
                 For CompFileNameCount As Integer = 0 To oAssembledComponent.PartFiles.Count - 1
                     If Not oAssembledComponent.PartFiles(CompFileNameCount).CurComponent Is Nothing Then
                         ' Only the file name part of the instance's path is compared with the

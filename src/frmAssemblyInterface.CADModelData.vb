@@ -38,7 +38,7 @@ Partial Public Class frmAssemblyInterface
                 ' added; for example, a table holding 5 rows plus two existing part files gets
                 ' rows 5 and 6.
                 Dim numrows As Integer = ComponentDataTable.Rows.Count
-                For Each partFile As Global_Renamed.PartFile In oAssComp.PartFiles
+                For Each partFile As Globals.PartFile In oAssComp.PartFiles
                     ' A part file that is no longer on disk is not listed; its path is reported
                     ' through missingPartFiles instead.
                     If My.Computer.FileSystem.GetFileInfo(partFile.Path).Exists Then
@@ -144,7 +144,7 @@ Partial Public Class frmAssemblyInterface
                 Next
                 ' The assembled-component collection is replaced wholesale; GUIDCavityColl and
                 ' InvalidCompColl are passed along with it.
-                AssembledCompColl = Global_Renamed.GetExistingAssembledComponents(oApp, oAssDoc, _
+                AssembledCompColl = Globals.GetExistingAssembledComponents(oApp, oAssDoc, _
                                                                                 oManifoldComp, GUIDCavityColl, _
                                                                                 InvalidCompColl)
 
