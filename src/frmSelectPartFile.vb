@@ -264,15 +264,13 @@ Public Class frmSelectPartFile
     End Sub
 
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        Dim Node As System.Windows.Forms.TreeNode = e.Node
         ' Keyboard navigation in the tree reaches the file list through this path; mouse clicks
         ' also arrive through NodeClick.
-        GetFilesOfSelectedTreeNodeFolder(Node)
+        GetFilesOfSelectedTreeNodeFolder(e.Node)
     End Sub
 
     Private Sub TreeView1_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
-        Dim Node As System.Windows.Forms.TreeNode = eventArgs.Node
-        GetFilesOfSelectedTreeNodeFolder(Node)
+        GetFilesOfSelectedTreeNodeFolder(eventArgs.Node)
     End Sub
     Private Sub PopulateTreeView()
         Dim intI As Integer
