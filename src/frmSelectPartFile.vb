@@ -143,7 +143,7 @@ Public Class frmSelectPartFile
         e.KeyChar = Chr(KeyAsciiCode)
         ' Enter in the search box starts a search. Marking the key handled here keeps the text
         ' box's own KeyPress from running the search a second time.
-        If KeyAsciiCode = 13 And TextPartFile.Focused = True Then
+        If KeyAsciiCode = Keys.Enter And TextPartFile.Focused = True Then
             e.Handled = True
             CmdSearchPart.Focus()
             Call CmdSearchPart.PerformClick()
