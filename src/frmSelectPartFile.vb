@@ -630,7 +630,7 @@ Public Class frmSelectPartFile
     ''' step, and is enabled only when the item is not the last.
     ''' </summary>
     Private Sub cmdDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDown.Click
-        Dim oItemPrev As New ListViewItem()
+        Dim oItemNext As New ListViewItem()
         Dim oItemCur As New ListViewItem()
         Dim intIndxSel As Integer
         Dim intIndxDn As Integer
@@ -638,11 +638,11 @@ Public Class frmSelectPartFile
         UpdateRequired = True
         intIndxSel = LstCompSelectedFiles.SelectedIndices(0)
         intIndxDn = intIndxSel + 1
-        oItemPrev = LstCompSelectedFiles.Items(intIndxDn)
+        oItemNext = LstCompSelectedFiles.Items(intIndxDn)
         oItemCur = LstCompSelectedFiles.Items(intIndxSel)
         LstCompSelectedFiles.Items(intIndxSel) = bkupItem
         LstCompSelectedFiles.Items(intIndxDn) = New ListViewItem
-        LstCompSelectedFiles.Items(intIndxSel) = oItemPrev
+        LstCompSelectedFiles.Items(intIndxSel) = oItemNext
         LstCompSelectedFiles.Items(intIndxDn) = oItemCur
         Me.LstCompSelectedFiles.FocusedItem = oItemCur
         Me.LstCompSelectedFiles.SelectedIndices.Clear()
