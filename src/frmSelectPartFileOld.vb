@@ -43,7 +43,7 @@ Public Class frmSelectPartFileOld
 
     End Sub
 
-    Private Sub frmSelectPartFile_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmSelectPartFileOld_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
 
 
@@ -57,7 +57,7 @@ Public Class frmSelectPartFileOld
     End Sub
 
 
-    Private Sub frmSelectPartFile_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmSelectPartFileOld_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
 
@@ -69,7 +69,7 @@ Public Class frmSelectPartFileOld
 
 
     End Sub
-    Private Sub frmSelectPartFile_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSelectPartFileOld_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Dim strFileName, strFilePath As String
 
