@@ -109,7 +109,7 @@ Public Class frmAutoAssembleComponents
 
             Dim bPlugValveAssembled As Boolean
             Dim strPlugValveCompID As String
-            Dim vPlugValveCompArr As Object
+            Dim vComponentArr As Object
             Dim strPlugValveList() As String
             Dim bStatus As Boolean
             Dim strFilePath As String
@@ -127,8 +127,8 @@ Public Class frmAutoAssembleComponents
             CADModelsTypeList = New SortedList(Of String, AssembleFileType)
             ' False asks for components at every level, not just the top level; the result is
             ' Nothing when the assembly has none.
-            vPlugValveCompArr = assemblyDoc.GetComponents(False)
-            If (IsNothing(vPlugValveCompArr)) Then
+            vComponentArr = assemblyDoc.GetComponents(False)
+            If (IsNothing(vComponentArr)) Then
                 MsgBox(resManager.GetString("NoManifoldFoundInTheAssembly"), MsgBoxStyle.Information, "MDTools 960")
                 Return False
             End If
@@ -136,8 +136,8 @@ Public Class frmAutoAssembleComponents
             ' The first component whose cavity list GetCavList can fill is taken as the manifold,
             ' and the remaining components are not checked. CavityList keeps that component's
             ' cavities.
-            For j = LBound(vPlugValveCompArr) To UBound(vPlugValveCompArr)
-                oComponent = vPlugValveCompArr(j)
+            For j = LBound(vComponentArr) To UBound(vComponentArr)
+                oComponent = vComponentArr(j)
                 If frmAssemblyInterface.GetCavList(CavityList, oComponent, False) Then
                     manifoldComponent = oComponent
                     Exit For
