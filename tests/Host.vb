@@ -20,7 +20,7 @@ Public Class Host
 
     Public Function Open(Optional ByVal file As String = "Assembly.SLDASM") As ModelDoc2
         Dim errors As Integer, warnings As Integer
-        Return App.OpenDoc6(Path.Combine(Folder, Sample, file), 2, 0, "", errors, warnings)
+        Return App.OpenDoc6(Path.Combine(Folder, Sample, file), swDocumentTypes_e.swDocASSEMBLY, 0, "", errors, warnings)
     End Function
 
     ''' <summary>Edits the scratch copy of the sample's manifold part before a test opens it.</summary>
