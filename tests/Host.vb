@@ -11,7 +11,7 @@ Public Class Host
 
     Public Sub New(Optional ByVal sample As String = "Manifold")
         Folder = Path.Combine("/tmp", "ElreZaTest" & Guid.NewGuid().ToString("N"))
-        CopyFolder(Path.Combine(DataFolder(), ""), Folder)
+        CopyFolder(DataFolder(), Folder)
         Environment.SetEnvironmentVariable("ELREZA_SETTINGS", Path.Combine(Folder, "ElreZa.ini"))
         Me.Sample = sample
     End Sub
