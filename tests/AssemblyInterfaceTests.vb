@@ -83,8 +83,7 @@ Public Class AssemblyInterfaceTests
         host.EditSchematic("</Accessory>", "</Accessory><Accessory/>")
         Dim doc As ModelDoc2 = host.Open()
         Using boxes As New MessageBoxes()
-            Dim form As New frmAssemblyInterface(host.App, doc, "1000")
-            form.showForm(True)
+            Call New frmAssemblyInterface(host.App, doc, "1000").showForm(True)
             host.WaitForForms()
             Assert.Equal("", boxes.All)
         End Using
