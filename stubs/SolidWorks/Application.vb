@@ -47,7 +47,7 @@ Namespace SolidWorks.Interop.sldworks
 
         ''' <summary>Activates and returns the document when it is of the type asked for (1 part, 2 assembly), as SolidWorks opens no part as an assembly or the reverse.</summary>
         Private Function WhenOfType(d As ModelDoc2Class, type As Integer) As ModelDoc2Class
-            If d Is Nothing OrElse (TypeOf d Is AssemblyDocClass) <> (type = 2) Then Return Nothing
+            If d Is Nothing OrElse (TypeOf d Is AssemblyDocClass) <> (type = swconst.swDocumentTypes_e.swDocASSEMBLY) Then Return Nothing
             Active = d
             Return d
         End Function

@@ -27,7 +27,7 @@ Namespace SolidWorks.Interop.sldworks
 
         ''' <summary>1 = part, 2 = assembly.</summary>
         Public Shadows Function [GetType]() As Integer Implements IModelDoc2.GetType
-            Return If(TypeOf Me Is AssemblyDocClass, 2, 1)
+            Return If(TypeOf Me Is AssemblyDocClass, swconst.swDocumentTypes_e.swDocASSEMBLY, swconst.swDocumentTypes_e.swDocPART)
         End Function
 
         Public Function GetTitle() As String Implements ModelDoc2.GetTitle
