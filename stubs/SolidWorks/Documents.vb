@@ -60,7 +60,7 @@ Namespace SolidWorks.Interop.sldworks
             Return Nothing
         End Function
 
-        '' <summary>A document without its own material shows the default grey, opaque.</summary>
+        ''' <summary>A document without its own material shows the default grey, opaque.</summary>
         Public Property MaterialPropertyValues As Object Implements ModelDoc2.MaterialPropertyValues
             Get
                 Return If(Material Is Nothing, New Double() {0.75, 0.75, 0.75, 1, 1, 0.5, 0.3, 0, 0}, Material.Clone())
