@@ -142,13 +142,13 @@ Module Globals
 
     Public dManifoldMaterialProps(8) As Double
     ''' <summary>
-    ''' Parameter names of the attribute definition. PropName1 holds the cavity GUID as a string and
-    ''' PropName2 the assembly order as a double. SaveProperty, GetAttributeDef and GetPropertyValue
+    ''' Parameter names of the attribute definition. PropNameCavityGUID holds the cavity GUID as a string and
+    ''' PropNameAssemblyOrder the assembly order as a double. SaveProperty, GetAttributeDef and GetPropertyValue
     ''' must all use the same names.
     ''' </summary>
-    Public Const PropName1 As String = "CavityGUID"
-    Public Const PropName2 As String = "AssemblyOrder"
-    Public Const PropName3 As String = "Free1"
+    Public Const PropNameCavityGUID As String = "CavityGUID"
+    Public Const PropNameAssemblyOrder As String = "AssemblyOrder"
+    Public Const PropNameFree1 As String = "Free1"
     ''' <summary>
     ''' Cache from lower-cased model path to its AssembleFileType, shared by ValidateOrificeCADModel
     ''' and IsCADModelOrifice so that each model file is opened only once. Nothing in this module
@@ -163,7 +163,7 @@ Module Globals
     ''' second one. Every failure, including a missing parameter, is swallowed, so the caller gets
     ''' no sign when nothing was written.
     ''' </summary>
-    Public Sub SaveProperty(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByRef oComp As Component2, ByVal PropValue1 As String, ByVal PropValue2 As Integer)
+    Public Sub SaveProperty(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByRef oComp As Component2, ByVal CavityGUID As String, ByVal AssemblyOrder As Integer)
         Try
             Dim attribute As Attribute = Nothing
             Dim attributedef As AttributeDef = GetAttributeDef(swApp)
@@ -187,12 +187,12 @@ Module Globals
             If (attribute IsNot Nothing) Then
                 Dim parameter As Parameter
                 Dim bValue As Boolean
-                parameter = attribute.GetParameter(PropName1)
-                bValue = parameter.SetStringValue(PropValue1)
+                parameter = attribute.GetParameter(PropNameCavityGUID)
+                bValue = parameter.SetStringValue(CavityGUID)
                 ' The order is written with SetDoubleValue and read back in GetPropertyValue with
                 ' CInt, so 2 is stored as 2.0 and comes back as 2.
-                parameter = attribute.GetParameter(PropName2)
-                bValue = parameter.SetDoubleValue(PropValue2)
+                parameter = attribute.GetParameter(PropNameAssemblyOrder)
+                bValue = parameter.SetDoubleValue(AssemblyOrder)
             End If
         Catch ex As Exception
 
@@ -209,9 +209,9 @@ Module Globals
         Dim iAttrDef As AttributeDef = swApp.DefineAttribute("VESTDefineAssemblyData")
         Dim bRet As Boolean
 
-        bRet = iAttrDef.AddParameter(PropName1, 1, 0, 0)
-        bRet = iAttrDef.AddParameter(PropName2, 2, 0, 0)
-        bRet = iAttrDef.AddParameter(PropName3, 1, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameCavityGUID, 1, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameAssemblyOrder, 2, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameFree1, 1, 0, 0)
         bRet = iAttrDef.Register
 
         Return iAttrDef
@@ -223,21 +223,21 @@ Module Globals
     ''' GetExistingAssembledComponents treats that as a component not placed by this tool and
     ''' ignores it.
     ''' </summary>
-    Public Function GetPropertyValue(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByVal oComp As Component2, ByRef PropValue2 As Integer) As String
+    Public Function GetPropertyValue(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByVal oComp As Component2, ByRef AssemblyOrder As Integer) As String
         Try
             Dim parameter As Parameter
             Dim attribute As Attribute = CType(oComp.FindAttribute(GetAttributeDef(swApp), 0), Attribute)
             If (attribute IsNot Nothing) Then
-                parameter = attribute.GetParameter(PropName2)
-                PropValue2 = CInt(parameter.GetDoubleValue)
-                parameter = attribute.GetParameter(PropName1)
+                parameter = attribute.GetParameter(PropNameAssemblyOrder)
+                AssemblyOrder = CInt(parameter.GetDoubleValue)
+                parameter = attribute.GetParameter(PropNameCavityGUID)
                 Return parameter.GetStringValue
             Else
-                PropValue2 = 0
+                AssemblyOrder = 0
                 Return String.Empty
             End If
         Catch ex As Exception
-            PropValue2 = 0
+            AssemblyOrder = 0
             Return String.Empty
         End Try
     End Function
