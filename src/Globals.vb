@@ -383,7 +383,6 @@ Module Globals
     ''' </summary>
     Public Function GetPrevStepIndexAtThisDepth(ByVal oCavityData As VESTReadCavityData960.Extensions.classes.CavityData, ByVal DepthVal As Double, Optional ByVal tolerenceValue As Double = 0.0) As Short
         Dim curdepth As Double
-        Dim prevIndex As Short = 0
 
         DepthVal += EvaluateToDouble(oCavityData.GetCircleDepth(0))
         Dim PrevStepIndex As Short = 0
@@ -414,9 +413,7 @@ Module Globals
 
         Next
 
-        prevIndex = PrevStepIndex
-
-        Return prevIndex
+        Return PrevStepIndex
     End Function
 
     ''' <summary>
@@ -958,8 +955,7 @@ Module Globals
     Private Function GetDistanceBetweenPoints(ByVal X1 As Double, ByVal Y1 As Double, ByVal Z1 As Double, ByVal X2 As Double, ByVal Y2 As Double, ByVal Z2 As Double) As Double
         ' Straight-line distance between two points in whatever unit they share; here both are in
         ' internal model units.
-        Dim tempval As Double = ((X1 - X2) ^ 2 + (Y1 - Y2) ^ 2 + (Z1 - Z2) ^ 2) ^ 0.5
-        Return tempval
+        Return ((X1 - X2) ^ 2 + (Y1 - Y2) ^ 2 + (Z1 - Z2) ^ 2) ^ 0.5
     End Function
 
 
