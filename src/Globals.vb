@@ -493,14 +493,14 @@ Module Globals
             'TO CHECK COMPONENT TRANSFORM BY CAVITY
             Dim mtTransofrm As MathTransform
 
-            Dim aa As Feature
+            Dim oCavitySketchFeat As Feature
             Dim oCavityAxis As MathVector
             Dim swEntity As Entity
 
-            aa = oCavity.GetFirstSubFeature()
-            Dim odatCavitySKDef As Sketch = aa.GetSpecificFeature2
+            oCavitySketchFeat = oCavity.GetFirstSubFeature()
+            Dim odatCavitySKDef As Sketch = oCavitySketchFeat.GetSpecificFeature2
             mtTransofrm = odatCavitySKDef.ModelToSketchTransform
-            aa = Nothing
+            oCavitySketchFeat = Nothing
             odatCavitySKDef = Nothing
 
 
@@ -928,7 +928,7 @@ Module Globals
                     oCavFeat = Nothing
                     mtTransofrm = Nothing
                     odatCavitySKDef = Nothing
-                    aa = Nothing
+                    oCavitySketchFeat = Nothing
                     tempCorrdinates = Nothing
                     oCavityAxis = Nothing
                     tempTransform = Nothing
@@ -1307,7 +1307,7 @@ Module Globals
             Try
                 ' CurComp is a copy of the stored structure, but its PartFiles list is shared, so
                 ' removing the part below also changes the stored group. The same holds for
-                ' curdispVariant when a part is added to an existing group.
+                ' existingPortGroup when a part is added to an existing group.
                 Dim CurComp As AssembledComponent = AssembledCompColl(i)
                 Dim CompId As String = CurComp.CompID
                 For j As Short = CurComp.PartFiles.Count - 1 To 0 Step -1
@@ -1318,24 +1318,24 @@ Module Globals
                                 Dim CavInfo As CavityInfo = CavInfoList.Item(CompId)
                                 If (Not (CavInfo Is Nothing)) Then
                                     If (CavInfo.IsFootPrint = True) And (CavInfo.CavityID = CavInfo.FootPrintID) Then
-                                        Dim tempcavinfoObj As New AssembledComponent
-                                        tempcavinfoObj.CompID = CavInfo.CompID & "-" & CavInfo.PortApplicationName
-                                        tempcavinfoObj.CavGUID = CurComp.CavGUID
-                                        If AssembledCompColl.Contains(tempcavinfoObj.CompID) Then
-                                            Dim curdispVariant As AssembledComponent = AssembledCompColl.Item(tempcavinfoObj.CompID)
+                                        Dim portGroup As New AssembledComponent
+                                        portGroup.CompID = CavInfo.CompID & "-" & CavInfo.PortApplicationName
+                                        portGroup.CavGUID = CurComp.CavGUID
+                                        If AssembledCompColl.Contains(portGroup.CompID) Then
+                                            Dim existingPortGroup As AssembledComponent = AssembledCompColl.Item(portGroup.CompID)
 
-                                            curdispVariant.PartFiles.Add(CurPart)
+                                            existingPortGroup.PartFiles.Add(CurPart)
                                             Try
-                                                curdispVariant.PartFiles.Sort(New PartFileComparer)
+                                                existingPortGroup.PartFiles.Sort(New PartFileComparer)
                                             Catch ex As Exception
                                             End Try
 
                                         Else
 
-                                            tempcavinfoObj.PartFiles = New List(Of PartFile)
-                                            tempcavinfoObj.PartFiles.Add(CurPart)
+                                            portGroup.PartFiles = New List(Of PartFile)
+                                            portGroup.PartFiles.Add(CurPart)
 
-                                            AssembledCompColl.Add(tempcavinfoObj, tempcavinfoObj.CompID)
+                                            AssembledCompColl.Add(portGroup, portGroup.CompID)
 
                                         End If
 
