@@ -13,7 +13,7 @@ Public Class CavityInfo
     ''' is set.
     ''' </summary>
     Private mvarCavity As Object
-    Private mvarCavityName As String
+    Private mvarCompID As String
     Private mvarCavityID As String '//A unique ID based on CompID + "_" + Incremental Counter
     Private mvarIsFootPrint As Boolean
     Private mvarFootPrintID As String '//Contains the CompID if IsFootprint = True
@@ -122,16 +122,16 @@ Public Class CavityInfo
 
 
     ''' <summary>
-    ''' No CavityName property exists; CompID reads and writes mvarCavityName, so the component ID
-    ''' and that field are one value.
+    ''' No CavityName property exists; the cavity is named by its component ID, which CompID reads
+    ''' and writes.
     ''' </summary>
     Public Property CompID() As String
         Get
 
-            CompID = mvarCavityName
+            CompID = mvarCompID
         End Get
         Set(ByVal Value As String)
-            mvarCavityName = Value
+            mvarCompID = Value
         End Set
     End Property
     Public Property CavityNameInLibrary() As String
@@ -259,7 +259,7 @@ Public Class CavityInfo
     ''' </summary>
     Public Sub New()
         mvarCavity = Nothing
-        mvarCavityName = ""
+        mvarCompID = ""
         mvarCavityID = ""
         mvarFootPrintID = ""
         mvarIsFootPrint = False
