@@ -139,15 +139,15 @@ Public Class frmStatus
     End Sub
 
     Private Sub frmStatus_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        Dim existingAssembledComponentsSet2 As Collection
-        Dim cavCounter3 As Integer
+        Dim invalidComponents As Collection
+        Dim cavCounter As Integer
         Dim existingAssembledComponentsSet As Collection
         Dim libPath As String
         Dim currUOM As swLengthUnit_e
         Dim plugLibraryUOM As String
         Dim i As Integer
         Dim cavityCollection As CavCollect
-        Dim cavInfo4 As CavityInfo
+        Dim cavInfo As CavityInfo
         Dim objCavityComponentModel As Component2
         Dim Materialprop As Object
         Dim AllComponentsInAssembly As Object
@@ -241,12 +241,12 @@ Public Class frmStatus
                 assemblyDoc.GraphicsRedraw2()
             End If
             Application.DoEvents()
-            existingAssembledComponentsSet2 = New Collection
+            invalidComponents = New Collection
             ' Returns the existing plugs keyed by CompID, the key IsAlreadyAssembled looks up.
-            existingAssembledComponentsSet = GetExistingAssembledComponents(swApp, assemblyDoc, manifoldComponent, assembleCav.GUIDCavityColl, existingAssembledComponentsSet2)
+            existingAssembledComponentsSet = GetExistingAssembledComponents(swApp, assemblyDoc, manifoldComponent, assembleCav.GUIDCavityColl, invalidComponents)
             Application.DoEvents()
 
-            cavInfo4 = New CavityInfo
+            cavInfo = New CavityInfo
             Application.DoEvents()
             ' Every insertion, and any deletion IsAlreadyAssembled makes, falls inside this
             ' record, so one undo named AssemblePlugs reverses the whole run.
@@ -273,43 +273,43 @@ Public Class frmStatus
             assembleCav.oCavInfoList = New CavCollect
             assembleCav.GetCavList(assembleCav.oCavInfoList, manifoldComponent, False)
             ' CavCollect is indexed from 1 to Count.
-            For cavCounter3 = 1 To cavityCollection.Count
-                cavInfo4 = cavityCollection.Item(cavCounter3)
+            For cavCounter = 1 To cavityCollection.Count
+                cavInfo = cavityCollection.Item(cavCounter)
 
                 ' Cavities whose plug is already mated correctly are skipped; plugs with invalid
                 ' mates are deleted by IsAlreadyAssembled and inserted again here.
-                If IsAlreadyAssembled(cavInfo4.CompID, existingAssembledComponentsSet) = False Then
-                    If cavInfo4.IsFootPrint = False Then
-                        PartFilePath = plugLibrary.GetFilePath(cavInfo4.CavityNameInLibrary)
+                If IsAlreadyAssembled(cavInfo.CompID, existingAssembledComponentsSet) = False Then
+                    If cavInfo.IsFootPrint = False Then
+                        PartFilePath = plugLibrary.GetFilePath(cavInfo.CavityNameInLibrary)
                         If Trim(PartFilePath) = "" Then
                             ' The "Name-" key makes each missing name appear once, even when
                             ' several cavities share it.
-                            If ColNotAvail.Contains("Name-" & cavInfo4.CavityNameInLibrary) = False Then
+                            If ColNotAvail.Contains("Name-" & cavInfo.CavityNameInLibrary) = False Then
                                 IsMissing = True
-                                strMissingLib = strMissingLib & vbCrLf & vbTab & cavInfo4.CavityNameInLibrary
-                                ColNotAvail.Add(cavInfo4.CavityNameInLibrary, "Name-" & cavInfo4.CavityNameInLibrary)
+                                strMissingLib = strMissingLib & vbCrLf & vbTab & cavInfo.CavityNameInLibrary
+                                ColNotAvail.Add(cavInfo.CavityNameInLibrary, "Name-" & cavInfo.CavityNameInLibrary)
                             End If
                         Else
                             ReDim PartFileObject(0)
                             PartFileObject(0) = PartFilePath
                             ' AssembleComponent receives the plug path as a one-element array.
-                            assembleCav.AssembleComponent(manifoldComponent, cavInfo4, PartFileObject)
+                            assembleCav.AssembleComponent(manifoldComponent, cavInfo, PartFileObject)
                         End If
                     Else
                         ' A footprint cavity gets a plug only when its footprint group holds
                         ' exactly one DH cavity and no CV cavity.
-                        If IsCavityFootPrint(cavInfo4.FootPrintID, cavityCollection) = False Then
-                            PartFilePathFoot = plugLibrary.GetFilePath(cavInfo4.CavityNameInLibrary)
+                        If IsCavityFootPrint(cavInfo.FootPrintID, cavityCollection) = False Then
+                            PartFilePathFoot = plugLibrary.GetFilePath(cavInfo.CavityNameInLibrary)
                             If Trim(PartFilePathFoot) = "" Then
-                                If ColNotAvail.Contains("Name-" & cavInfo4.CavityNameInLibrary) = False Then
+                                If ColNotAvail.Contains("Name-" & cavInfo.CavityNameInLibrary) = False Then
                                     IsMissing = True
-                                    strMissingLib = strMissingLib & vbCrLf & vbTab & cavInfo4.CavityNameInLibrary
-                                    ColNotAvail.Add(cavInfo4.CavityNameInLibrary, "Name-" & cavInfo4.CavityNameInLibrary)
+                                    strMissingLib = strMissingLib & vbCrLf & vbTab & cavInfo.CavityNameInLibrary
+                                    ColNotAvail.Add(cavInfo.CavityNameInLibrary, "Name-" & cavInfo.CavityNameInLibrary)
                                 End If
                             Else
                                 ReDim PartFileObjectFoot(0)
                                 PartFileObjectFoot(0) = PartFilePathFoot
-                                assembleCav.AssembleComponent(manifoldComponent, cavInfo4, PartFileObjectFoot)
+                                assembleCav.AssembleComponent(manifoldComponent, cavInfo, PartFileObjectFoot)
                             End If
                         End If
                     End If
