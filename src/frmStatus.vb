@@ -344,15 +344,13 @@ Public Class frmStatus
     Private Function IsAlreadyAssembled(ByVal CompID As String, ByVal AssembledCompColl As Collection) As Boolean
         IsAlreadyAssembled = False
         Dim singleAssembledComponent As AssembledComponent
-        Dim swDoc As ModelDoc2
         If AssembledCompColl.Contains(CompID) = True Then
             singleAssembledComponent = AssembledCompColl.Item(CompID)
             If singleAssembledComponent.Status = MateStatus.OK Then
                 IsAlreadyAssembled = True
             ElseIf singleAssembledComponent.Status = MateStatus.Invalid Then
                 If Not singleAssembledComponent.PartFiles Is Nothing Then
-                    swDoc = assemblyDoc
-                    With swDoc
+                    With assemblyDoc
                         .ClearSelection2(True)
                         For Each partfile As PartFile In singleAssembledComponent.PartFiles
                             Try
