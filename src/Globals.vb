@@ -142,13 +142,13 @@ Module Globals
 
     Public dManifoldMaterialProps(8) As Double
     ''' <summary>
-    ''' Parameter names of the attribute definition. PropName1 holds the cavity GUID as a string and
-    ''' PropName2 the assembly order as a double. SaveProperty, GetAttributeDef and GetPropertyValue
+    ''' Parameter names of the attribute definition. PropNameCavityGUID holds the cavity GUID as a string and
+    ''' PropNameAssemblyOrder the assembly order as a double. SaveProperty, GetAttributeDef and GetPropertyValue
     ''' must all use the same names.
     ''' </summary>
-    Public Const PropName1 As String = "CavityGUID"
-    Public Const PropName2 As String = "AssemblyOrder"
-    Public Const PropName3 As String = "Free1"
+    Public Const PropNameCavityGUID As String = "CavityGUID"
+    Public Const PropNameAssemblyOrder As String = "AssemblyOrder"
+    Public Const PropNameFree1 As String = "Free1"
     ''' <summary>
     ''' Cache from lower-cased model path to its AssembleFileType, shared by ValidateOrificeCADModel
     ''' and IsCADModelOrifice so that each model file is opened only once. Nothing in this module
@@ -163,7 +163,7 @@ Module Globals
     ''' second one. Every failure, including a missing parameter, is swallowed, so the caller gets
     ''' no sign when nothing was written.
     ''' </summary>
-    Public Sub SaveProperty(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByRef oComp As Component2, ByVal PropValue1 As String, ByVal PropValue2 As Integer)
+    Public Sub SaveProperty(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByRef oComp As Component2, ByVal CavityGUID As String, ByVal AssemblyOrder As Integer)
         Try
             Dim attribute As Attribute = Nothing
             Dim attributedef As AttributeDef = GetAttributeDef(swApp)
@@ -187,12 +187,12 @@ Module Globals
             If (attribute IsNot Nothing) Then
                 Dim parameter As Parameter
                 Dim bValue As Boolean
-                parameter = attribute.GetParameter(PropName1)
-                bValue = parameter.SetStringValue(PropValue1)
+                parameter = attribute.GetParameter(PropNameCavityGUID)
+                bValue = parameter.SetStringValue(CavityGUID)
                 ' The order is written with SetDoubleValue and read back in GetPropertyValue with
                 ' CInt, so 2 is stored as 2.0 and comes back as 2.
-                parameter = attribute.GetParameter(PropName2)
-                bValue = parameter.SetDoubleValue(PropValue2)
+                parameter = attribute.GetParameter(PropNameAssemblyOrder)
+                bValue = parameter.SetDoubleValue(AssemblyOrder)
             End If
         Catch ex As Exception
 
@@ -209,9 +209,9 @@ Module Globals
         Dim iAttrDef As AttributeDef = swApp.DefineAttribute("VESTDefineAssemblyData")
         Dim bRet As Boolean
 
-        bRet = iAttrDef.AddParameter(PropName1, 1, 0, 0)
-        bRet = iAttrDef.AddParameter(PropName2, 2, 0, 0)
-        bRet = iAttrDef.AddParameter(PropName3, 1, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameCavityGUID, 1, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameAssemblyOrder, 2, 0, 0)
+        bRet = iAttrDef.AddParameter(PropNameFree1, 1, 0, 0)
         bRet = iAttrDef.Register
 
         Return iAttrDef
@@ -223,21 +223,21 @@ Module Globals
     ''' GetExistingAssembledComponents treats that as a component not placed by this tool and
     ''' ignores it.
     ''' </summary>
-    Public Function GetPropertyValue(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByVal oComp As Component2, ByRef PropValue2 As Integer) As String
+    Public Function GetPropertyValue(ByVal swApp As SldWorks, ByVal oAssDoc As ModelDoc2, ByVal oComp As Component2, ByRef AssemblyOrder As Integer) As String
         Try
             Dim parameter As Parameter
             Dim attribute As Attribute = CType(oComp.FindAttribute(GetAttributeDef(swApp), 0), Attribute)
             If (attribute IsNot Nothing) Then
-                parameter = attribute.GetParameter(PropName2)
-                PropValue2 = CInt(parameter.GetDoubleValue)
-                parameter = attribute.GetParameter(PropName1)
+                parameter = attribute.GetParameter(PropNameAssemblyOrder)
+                AssemblyOrder = CInt(parameter.GetDoubleValue)
+                parameter = attribute.GetParameter(PropNameCavityGUID)
                 Return parameter.GetStringValue
             Else
-                PropValue2 = 0
+                AssemblyOrder = 0
                 Return String.Empty
             End If
         Catch ex As Exception
-            PropValue2 = 0
+            AssemblyOrder = 0
             Return String.Empty
         End Try
     End Function
@@ -383,7 +383,6 @@ Module Globals
     ''' </summary>
     Public Function GetPrevStepIndexAtThisDepth(ByVal oCavityData As VESTReadCavityData960.Extensions.classes.CavityData, ByVal DepthVal As Double, Optional ByVal tolerenceValue As Double = 0.0) As Short
         Dim curdepth As Double
-        Dim prevIndex As Short = 0
 
         DepthVal += EvaluateToDouble(oCavityData.GetCircleDepth(0))
         Dim PrevStepIndex As Short = 0
@@ -414,9 +413,7 @@ Module Globals
 
         Next
 
-        prevIndex = PrevStepIndex
-
-        Return prevIndex
+        Return PrevStepIndex
     End Function
 
     ''' <summary>
@@ -496,14 +493,14 @@ Module Globals
             'TO CHECK COMPONENT TRANSFORM BY CAVITY
             Dim mtTransofrm As MathTransform
 
-            Dim aa As Feature
+            Dim oCavitySketchFeat As Feature
             Dim oCavityAxis As MathVector
             Dim swEntity As Entity
 
-            aa = oCavity.GetFirstSubFeature()
-            Dim odatCavitySKDef As Sketch = aa.GetSpecificFeature2
+            oCavitySketchFeat = oCavity.GetFirstSubFeature()
+            Dim odatCavitySKDef As Sketch = oCavitySketchFeat.GetSpecificFeature2
             mtTransofrm = odatCavitySKDef.ModelToSketchTransform
-            aa = Nothing
+            oCavitySketchFeat = Nothing
             odatCavitySKDef = Nothing
 
 
@@ -931,7 +928,7 @@ Module Globals
                     oCavFeat = Nothing
                     mtTransofrm = Nothing
                     odatCavitySKDef = Nothing
-                    aa = Nothing
+                    oCavitySketchFeat = Nothing
                     tempCorrdinates = Nothing
                     oCavityAxis = Nothing
                     tempTransform = Nothing
@@ -958,8 +955,7 @@ Module Globals
     Private Function GetDistanceBetweenPoints(ByVal X1 As Double, ByVal Y1 As Double, ByVal Z1 As Double, ByVal X2 As Double, ByVal Y2 As Double, ByVal Z2 As Double) As Double
         ' Straight-line distance between two points in whatever unit they share; here both are in
         ' internal model units.
-        Dim tempval As Double = ((X1 - X2) ^ 2 + (Y1 - Y2) ^ 2 + (Z1 - Z2) ^ 2) ^ 0.5
-        Return tempval
+        Return ((X1 - X2) ^ 2 + (Y1 - Y2) ^ 2 + (Z1 - Z2) ^ 2) ^ 0.5
     End Function
 
 
@@ -1311,7 +1307,7 @@ Module Globals
             Try
                 ' CurComp is a copy of the stored structure, but its PartFiles list is shared, so
                 ' removing the part below also changes the stored group. The same holds for
-                ' curdispVariant when a part is added to an existing group.
+                ' existingPortGroup when a part is added to an existing group.
                 Dim CurComp As AssembledComponent = AssembledCompColl(i)
                 Dim CompId As String = CurComp.CompID
                 For j As Short = CurComp.PartFiles.Count - 1 To 0 Step -1
@@ -1322,24 +1318,24 @@ Module Globals
                                 Dim CavInfo As CavityInfo = CavInfoList.Item(CompId)
                                 If (Not (CavInfo Is Nothing)) Then
                                     If (CavInfo.IsFootPrint = True) And (CavInfo.CavityID = CavInfo.FootPrintID) Then
-                                        Dim tempcavinfoObj As New AssembledComponent
-                                        tempcavinfoObj.CompID = CavInfo.CompID & "-" & CavInfo.PortApplicationName
-                                        tempcavinfoObj.CavGUID = CurComp.CavGUID
-                                        If AssembledCompColl.Contains(tempcavinfoObj.CompID) Then
-                                            Dim curdispVariant As AssembledComponent = AssembledCompColl.Item(tempcavinfoObj.CompID)
+                                        Dim portGroup As New AssembledComponent
+                                        portGroup.CompID = CavInfo.CompID & "-" & CavInfo.PortApplicationName
+                                        portGroup.CavGUID = CurComp.CavGUID
+                                        If AssembledCompColl.Contains(portGroup.CompID) Then
+                                            Dim existingPortGroup As AssembledComponent = AssembledCompColl.Item(portGroup.CompID)
 
-                                            curdispVariant.PartFiles.Add(CurPart)
+                                            existingPortGroup.PartFiles.Add(CurPart)
                                             Try
-                                                curdispVariant.PartFiles.Sort(New PartFileComparer)
+                                                existingPortGroup.PartFiles.Sort(New PartFileComparer)
                                             Catch ex As Exception
                                             End Try
 
                                         Else
 
-                                            tempcavinfoObj.PartFiles = New List(Of PartFile)
-                                            tempcavinfoObj.PartFiles.Add(CurPart)
+                                            portGroup.PartFiles = New List(Of PartFile)
+                                            portGroup.PartFiles.Add(CurPart)
 
-                                            AssembledCompColl.Add(tempcavinfoObj, tempcavinfoObj.CompID)
+                                            AssembledCompColl.Add(portGroup, portGroup.CompID)
 
                                         End If
 
