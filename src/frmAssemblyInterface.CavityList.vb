@@ -144,11 +144,11 @@ Partial Public Class frmAssemblyInterface
 	''' a row holding "V1". Returns Nothing when no row matches.
 	''' </summary>
 	Private Function GetCompListRowByID(ByVal CompID As String) As DataGridViewRow
-		Dim iCount As DataGridViewRow
+		Dim CompRow As DataGridViewRow
 
-    For Each iCount In datagridCompList.Rows
-			If iCount.Cells(0).Value.ToString.ToLower = CompID.ToLower Then
-				Return iCount
+    For Each CompRow In datagridCompList.Rows
+			If CompRow.Cells(0).Value.ToString.ToLower = CompID.ToLower Then
+				Return CompRow
 			End If
 		Next
 		Return Nothing
@@ -251,7 +251,7 @@ Partial Public Class frmAssemblyInterface
     frmSelectPartFileNew = Nothing
   End Sub
 
-  Private Sub cmdSelectPart_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPartOld.Click
+  Private Sub cmdSelectPartOld_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPartOld.Click
 
     Dim frmSelectPartFileNew As frmSelectPartFileOld
     Dim oFSO As FileSystemObject
