@@ -106,7 +106,7 @@ Partial Public Class frmAssemblyInterface
         End Try
 
         'Validate Component ID
-        Dim ExprMatchedCompIDColl As Collection
+        Dim CheckedCADModelColl As Collection
         Dim sCADName As String
         Dim blnMessage As Boolean
         Dim oCAVinfo As CavityInfo
@@ -119,7 +119,7 @@ Partial Public Class frmAssemblyInterface
         Dim sMessage1 As String = ""
         ' Collects every model name checked in the first pass, so the models can be closed again
         ' if the user declines to continue.
-        ExprMatchedCompIDColl = New Collection
+        CheckedCADModelColl = New Collection
 
         'Validate CAD Model
         Try
@@ -174,7 +174,7 @@ Partial Public Class frmAssemblyInterface
                                     End If
                                 End If
                                 'Add the CAD Models to a Collection
-                                ExprMatchedCompIDColl.Add(sCADName)
+                                CheckedCADModelColl.Add(sCADName)
                             Next
                         End If
                         oCAVinfo = Nothing
@@ -227,7 +227,7 @@ Partial Public Class frmAssemblyInterface
                 Dim sCADModel As String
 
                 'Close the oppend Orifice
-                For Each sCADModel In ExprMatchedCompIDColl
+                For Each sCADModel In CheckedCADModelColl
                     Try
                         oApp.CloseDoc(sCADModel)
                     Catch ex As Exception
