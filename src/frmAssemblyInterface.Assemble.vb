@@ -167,7 +167,7 @@ Partial Public Class frmAssemblyInterface
                                 ' outside 1 to 12 is listed as missing thread information,
                                 ' provided blnMessage came back True.
                                 If oCAVinfo.CavityTypeForOrifice <> "" Then
-                                    If oCAVinfo.CavityType = "CV" And oCAVinfo.CavityTypeForOrifice = 2 And ((oCAVinfo.OrificeStartIndex <= 0) Or (oCAVinfo.OrificeStartIndex >= 13)) Then
+                                    If oCAVinfo.CavityType = "CV" And oCAVinfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice And ((oCAVinfo.OrificeStartIndex <= 0) Or (oCAVinfo.OrificeStartIndex >= 13)) Then
                                         If blnMessage = True Then
                                             sMessage1 &= oCAVinfo.CompID & vbCrLf
                                         End If

@@ -405,13 +405,13 @@ Partial Public Class frmAssemblyInterface
                   ' type 0. It also supplies the start step and cavity name.
                   If GetAttachedOrificeData(oCavData, bOrificeProvided, OrificeStartStep, OrificePortsCount, IsOrificeFromHydraw, OrificeNodeID, OrificeCavityName) Then
                     If bOrificeProvided Then
-                      oCavityInfo.CavityTypeForOrifice = 2
+                      oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice
                     Else
                       If oCavData.IsFootPrint Then
-                        oCavityInfo.CavityTypeForOrifice = 3
+                        oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.UnMergedOrifice
                         oCavityInfo.IsOrificePlug = True
                       Else
-                        oCavityInfo.CavityTypeForOrifice = 0
+                        oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.CVExPortsWithOrifice
                       End If
                     End If
                     If IsOrificeFromHydraw Then
@@ -421,19 +421,19 @@ Partial Public Class frmAssemblyInterface
                     oCavityInfo.MergeOrificeCavityName = OrificeCavityName
                   ElseIf (oCavData.CavityType.ToUpper = "Port".ToUpper Or oCavData.CavityType.ToUpper = "CV".ToUpper) And oCavData.Free1.Trim <> "" Then
 
-                    oCavityInfo.CavityTypeForOrifice = 3
+                    oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.UnMergedOrifice
                     If oCavData.CavityType.ToUpper = "CV".ToUpper And oCavData.Free1.Trim <> "" Then 'Get the orifice start index for a 2 port orifice in a slot CV collar
                       If oCavData.ThreadCircle.Trim <> "" Then
                         oCavityInfo.OrificeStartIndex = oCavData.ThreadCircle
                       End If
-                      oCavityInfo.CavityTypeForOrifice = 2
+                      oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice
                     Else
                       oCavityInfo.OrificeStartIndex = 0
                     End If
 
                     oCavityInfo.IsOrificePlug = True
                   Else
-                    oCavityInfo.CavityTypeForOrifice = 1
+                    oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.CVExPortsWithOutOrifice
                   End If
                   'In case of port set the threading step
                   If oCavData.CavityType.ToUpper = "Port".ToUpper And oCavData.Free1.Trim = "" Then

@@ -213,7 +213,7 @@ Partial Public Class frmAssemblyInterface
                         bAddFlg = True
                     Else
                         If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
-                            If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = 3 Then
+                            If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.UnMergedOrifice Then
                                 bAddFlg = True
                             End If
                         End If
@@ -319,7 +319,7 @@ Partial Public Class frmAssemblyInterface
                                 If Not DBUtility Is Nothing Then
                                     Dim blnOrificePlug As Boolean = False
                                     If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
-                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = 0 Then
+                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.CVExPortsWithOrifice Then
                                             blnOrificePlug = True
                                         End If
                                     End If
@@ -342,13 +342,13 @@ Partial Public Class frmAssemblyInterface
                                 Dim blnTreatAsOrificePlug As Boolean = False
                                 If oCavInfoList.Item(I).IsFootPrint Then
                                     If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
-                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = 3 Then
+                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.UnMergedOrifice Then
                                             blnTreatAsOrificePlug = True
                                         End If
                                     End If
                                 Else
                                     If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
-                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = 0 Then
+                                        If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.CVExPortsWithOrifice Then
                                             blnTreatAsOrificePlug = True
                                         End If
                                     End If
@@ -422,7 +422,7 @@ Partial Public Class frmAssemblyInterface
                     ' paths to tmpList.
                     If oCavInfoList.Item(I).IsFootPrint = True AndAlso oCavInfoList.Item(I).CavityID = oCavInfoList.Item(I).FootPrintID Then
                         If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
-                            If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = 3 Then
+                            If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.UnMergedOrifice Then
                                 ReDim opRowItems(5)
                                 opRowItems(0) = oCavInfoList.Item(I).CompID & "-" & oCavInfoList.Item(I).PortApplicationName
                                 opRowItems(1) = oCavInfoList.Item(I).CavityNameInLibrary & "-" & oCavInfoList.Item(I).MergeOrificeCavityName
