@@ -370,7 +370,7 @@ Partial Public Class frmAssemblyInterface
             oAttribute = oManifoldComp.GetModelDoc2().FeatureByName("VESTSchematicData").GetSpecificFeature2
             'Obtain the stored on the model file
             oParameter = oAttribute.GetParameter("ManifoldData")
-            Return CStr(oParameter.GetStringValue)
+            Return oParameter.GetStringValue
         Catch ex As Exception
             Return String.Empty
         End Try

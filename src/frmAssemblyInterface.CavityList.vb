@@ -604,14 +604,14 @@ NextAction:
           End If
 
           If Not xmlNode1.Attributes.GetNamedItem("CavityName") Is Nothing Then
-            OrificeCavityName = CStr(xmlNode1.Attributes.GetNamedItem("CavityName").Value)
+            OrificeCavityName = xmlNode1.Attributes.GetNamedItem("CavityName").Value
           End If
           ' OrificeNodeID is read only when IsOrificeFromHydraw is True after this child's
           ' attributes are read, which may be a value left from an earlier child or from the
           ' caller.
           If IsOrificeFromHydraw Then 'If orifice is from hydraw then get the merge cavity node id
             If Not xmlNode1.Attributes.GetNamedItem("OrificeNodeID") Is Nothing Then
-              MergedOrificeID = CStr(xmlNode1.Attributes.GetNamedItem("OrificeNodeID").Value)
+              MergedOrificeID = xmlNode1.Attributes.GetNamedItem("OrificeNodeID").Value
             End If
           End If
         Next
