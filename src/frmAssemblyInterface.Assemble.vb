@@ -64,10 +64,9 @@ Partial Public Class frmAssemblyInterface
         Try
             If InvalidCompColl.Count > 0 Then
                 Dim sMessage As String = resManager.GetString("SomeUnreferencedCadModelsFoundInTheAssembly") & vbCrLf & resManager.GetString("DeleteAll")
-                ' The button styles add up to 3, which Windows shows as Yes/No/Cancel. Yes
-                ' deletes, Cancel aborts the whole run, and No falls through and keeps the
+                ' Yes deletes, Cancel aborts the whole run, and No falls through and keeps the
                 ' unreferenced parts.
-                myRes = MsgBox(sMessage, MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, _
+                myRes = MsgBox(sMessage, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNoCancel, _
                 "MDTools 960")
 
                 ' Aborting still rebuilds, closes the undo recording and redraws, so the view is
