@@ -302,8 +302,8 @@ Partial Public Class frmAssemblyInterface
             CustomMenu.Items.Add(oMenuItemBH)
             CustomMenu.Items.Add(oMenuItemOP)
 
-            ' Shown just under the bottom-left corner of pnlCavityType.
-            CustomMenu.Show(pnlCavityType, -1, pnlCavityType.Height() - 1)
+            ' Shown just under the bottom-left corner of Panel1.
+            CustomMenu.Show(Panel1, -1, Panel1.Height() - 1)
             CustomMenu = Nothing
         Catch ex As Exception
         End Try

@@ -32,7 +32,7 @@ Partial Class frmAssemblyInterface
     Public WithEvents cmdBrowse As System.Windows.Forms.Button
     Public WithEvents txtPartFileDirectory As System.Windows.Forms.TextBox
     Public WithEvents AssembleCoil As System.Windows.Forms.Button
-    Public WithEvents lblPartFileDirectory As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents folderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents ChkShowAll As System.Windows.Forms.CheckBox
     Friend WithEvents cmdSelectPart As System.Windows.Forms.Button
@@ -40,10 +40,10 @@ Partial Class frmAssemblyInterface
     Friend WithEvents cmdUp As System.Windows.Forms.Button
     Friend WithEvents cmdDelete As System.Windows.Forms.Button
     Friend WithEvents cmdDown As System.Windows.Forms.Button
-    Friend WithEvents cmdTestAutoAssemble As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents datagridCompList As System.Windows.Forms.DataGridView
     Friend WithEvents OpenSldPrtDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents pnlCavityType As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents lblCavityType As System.Windows.Forms.Label
     Friend WithEvents clmCompID As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents clmCavName As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -26,7 +26,7 @@ Partial Class frmAssemblyInterface
         Me.cmdBrowse = New System.Windows.Forms.Button()
         Me.AssembleCoil = New System.Windows.Forms.Button()
         Me.txtPartFileDirectory = New System.Windows.Forms.TextBox()
-        Me.lblPartFileDirectory = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
         Me.Imgicon1 = New System.Windows.Forms.ImageList(Me.components)
         Me.folderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog()
         Me.ChkShowAll = New System.Windows.Forms.CheckBox()
@@ -37,7 +37,7 @@ Partial Class frmAssemblyInterface
         Me.cmdUp = New System.Windows.Forms.Button()
         Me.cmdDelete = New System.Windows.Forms.Button()
         Me.cmdDown = New System.Windows.Forms.Button()
-        Me.cmdTestAutoAssemble = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
         Me.datagridCompList = New System.Windows.Forms.DataGridView()
         Me.clmCompID = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.clmCavName = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -46,11 +46,11 @@ Partial Class frmAssemblyInterface
         Me.clmCavityType = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.CavityTypeForOrifice = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.OpenSldPrtDialog = New System.Windows.Forms.OpenFileDialog()
-        Me.pnlCavityType = New System.Windows.Forms.Panel()
+        Me.Panel1 = New System.Windows.Forms.Panel()
         Me.lblCavityType = New System.Windows.Forms.Label()
         CType(Me.datagridPartList, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.datagridCompList, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.pnlCavityType.SuspendLayout()
+        Me.Panel1.SuspendLayout()
         Me.SuspendLayout()
         '
         'cmdOVerride
@@ -168,19 +168,19 @@ Partial Class frmAssemblyInterface
         Me.txtPartFileDirectory.TabIndex = 3
         Me.ToolTip1.SetToolTip(Me.txtPartFileDirectory, "Part files directory path")
         '
-        'lblPartFileDirectory
+        'Label1
         '
-        Me.lblPartFileDirectory.AutoSize = True
-        Me.lblPartFileDirectory.BackColor = System.Drawing.SystemColors.Control
-        Me.lblPartFileDirectory.Cursor = System.Windows.Forms.Cursors.Default
-        Me.lblPartFileDirectory.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblPartFileDirectory.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblPartFileDirectory.Location = New System.Drawing.Point(7, 11)
-        Me.lblPartFileDirectory.Name = "lblPartFileDirectory"
-        Me.lblPartFileDirectory.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.lblPartFileDirectory.Size = New System.Drawing.Size(95, 13)
-        Me.lblPartFileDirectory.TabIndex = 2
-        Me.lblPartFileDirectory.Text = "CAD Model Library"
+        Me.Label1.AutoSize = True
+        Me.Label1.BackColor = System.Drawing.SystemColors.Control
+        Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Label1.Location = New System.Drawing.Point(7, 11)
+        Me.Label1.Name = "Label1"
+        Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label1.Size = New System.Drawing.Size(95, 13)
+        Me.Label1.TabIndex = 2
+        Me.Label1.Text = "CAD Model Library"
         '
         'Imgicon1
         '
@@ -316,19 +316,19 @@ Partial Class frmAssemblyInterface
         Me.cmdDown.TabIndex = 12
         Me.cmdDown.UseVisualStyleBackColor = True
         '
-        'cmdTestAutoAssemble
+        'Button1
         '
-        Me.cmdTestAutoAssemble.BackColor = System.Drawing.SystemColors.ControlDark
-        Me.cmdTestAutoAssemble.FlatAppearance.BorderSize = 0
-        Me.cmdTestAutoAssemble.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.cmdTestAutoAssemble.ForeColor = System.Drawing.SystemColors.Control
-        Me.cmdTestAutoAssemble.Location = New System.Drawing.Point(388, 501)
-        Me.cmdTestAutoAssemble.Name = "cmdTestAutoAssemble"
-        Me.cmdTestAutoAssemble.Size = New System.Drawing.Size(122, 25)
-        Me.cmdTestAutoAssemble.TabIndex = 14
-        Me.cmdTestAutoAssemble.Text = "Test Auto Assemble"
-        Me.cmdTestAutoAssemble.UseVisualStyleBackColor = False
-        Me.cmdTestAutoAssemble.Visible = False
+        Me.Button1.BackColor = System.Drawing.SystemColors.ControlDark
+        Me.Button1.FlatAppearance.BorderSize = 0
+        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button1.ForeColor = System.Drawing.SystemColors.Control
+        Me.Button1.Location = New System.Drawing.Point(388, 501)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(122, 25)
+        Me.Button1.TabIndex = 14
+        Me.Button1.Text = "Test Auto Assemble"
+        Me.Button1.UseVisualStyleBackColor = False
+        Me.Button1.Visible = False
         '
         'datagridCompList
         '
@@ -434,16 +434,16 @@ Partial Class frmAssemblyInterface
         Me.OpenSldPrtDialog.Filter = "Solidworks Part Files|*.sldprt"
         Me.OpenSldPrtDialog.Title = "Select MDTools Manifold"
         '
-        'pnlCavityType
+        'Panel1
         '
-        Me.pnlCavityType.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.pnlCavityType.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.pnlCavityType.Controls.Add(Me.lblCavityType)
-        Me.pnlCavityType.Location = New System.Drawing.Point(9, 353)
-        Me.pnlCavityType.Margin = New System.Windows.Forms.Padding(0)
-        Me.pnlCavityType.Name = "pnlCavityType"
-        Me.pnlCavityType.Size = New System.Drawing.Size(102, 22)
-        Me.pnlCavityType.TabIndex = 21
+        Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel1.Controls.Add(Me.lblCavityType)
+        Me.Panel1.Location = New System.Drawing.Point(9, 353)
+        Me.Panel1.Margin = New System.Windows.Forms.Padding(0)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(102, 22)
+        Me.Panel1.TabIndex = 21
         '
         'lblCavityType
         '
@@ -466,9 +466,9 @@ Partial Class frmAssemblyInterface
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.ClientSize = New System.Drawing.Size(784, 391)
-        Me.Controls.Add(Me.pnlCavityType)
+        Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.datagridCompList)
-        Me.Controls.Add(Me.cmdTestAutoAssemble)
+        Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.cmdUp)
         Me.Controls.Add(Me.cmdDelete)
         Me.Controls.Add(Me.cmdDown)
@@ -482,7 +482,7 @@ Partial Class frmAssemblyInterface
         Me.Controls.Add(Me.cmdBrowse)
         Me.Controls.Add(Me.txtPartFileDirectory)
         Me.Controls.Add(Me.AssembleCoil)
-        Me.Controls.Add(Me.lblPartFileDirectory)
+        Me.Controls.Add(Me.Label1)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.KeyPreview = True
@@ -499,8 +499,8 @@ Partial Class frmAssemblyInterface
         Me.Text = "Assembly Interface"
         CType(Me.datagridPartList, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.datagridCompList, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.pnlCavityType.ResumeLayout(False)
-        Me.pnlCavityType.PerformLayout()
+        Me.Panel1.ResumeLayout(False)
+        Me.Panel1.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

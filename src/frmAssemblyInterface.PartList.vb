@@ -700,7 +700,7 @@ Partial Public Class frmAssemblyInterface
         UpdateButtonsState(selectedRowIndex)        
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles cmdTestAutoAssemble.Click
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
 
         ' Assembly runs against oApp.ActiveDoc rather than oAssDoc, and the CAssemble instance is
         ' released right after AutoAssembleComp returns.
@@ -708,14 +708,14 @@ Partial Public Class frmAssemblyInterface
 
     End Sub
 
-    Private Sub Button1_MouseEnter(sender As Object, e As System.EventArgs) Handles cmdTestAutoAssemble.MouseEnter
-        cmdTestAutoAssemble.ForeColor = System.Drawing.SystemColors.ControlText
+    Private Sub Button1_MouseEnter(sender As Object, e As System.EventArgs) Handles Button1.MouseEnter
+        Button1.ForeColor = System.Drawing.SystemColors.ControlText
     End Sub
 
-    Private Sub Button1_MouseLeave(sender As Object, e As System.EventArgs) Handles cmdTestAutoAssemble.MouseLeave
+    Private Sub Button1_MouseLeave(sender As Object, e As System.EventArgs) Handles Button1.MouseLeave
         ' Control is the system colour for control surfaces, so the button text blends into a
         ' default button background until the pointer enters.
-        cmdTestAutoAssemble.ForeColor = System.Drawing.SystemColors.Control
+        Button1.ForeColor = System.Drawing.SystemColors.Control
     End Sub
 
   
