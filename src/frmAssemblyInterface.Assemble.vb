@@ -64,10 +64,9 @@ Partial Public Class frmAssemblyInterface
         Try
             If InvalidCompColl.Count > 0 Then
                 Dim sMessage As String = resManager.GetString("SomeUnreferencedCadModelsFoundInTheAssembly") & vbCrLf & resManager.GetString("DeleteAll")
-                ' The button styles add up to 3, which Windows shows as Yes/No/Cancel. Yes
-                ' deletes, Cancel aborts the whole run, and No falls through and keeps the
+                ' Yes deletes, Cancel aborts the whole run, and No falls through and keeps the
                 ' unreferenced parts.
-                myRes = MsgBox(sMessage, MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, _
+                myRes = MsgBox(sMessage, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNoCancel, _
                 "MDTools 960")
 
                 ' Aborting still rebuilds, closes the undo recording and redraws, so the view is
@@ -106,7 +105,7 @@ Partial Public Class frmAssemblyInterface
         End Try
 
         'Validate Component ID
-        Dim ExprMatchedCompIDColl As Collection
+        Dim CheckedCADModelColl As Collection
         Dim sCADName As String
         Dim blnMessage As Boolean
         Dim oCAVinfo As CavityInfo
@@ -119,7 +118,7 @@ Partial Public Class frmAssemblyInterface
         Dim sMessage1 As String = ""
         ' Collects every model name checked in the first pass, so the models can be closed again
         ' if the user declines to continue.
-        ExprMatchedCompIDColl = New Collection
+        CheckedCADModelColl = New Collection
 
         'Validate CAD Model
         Try
@@ -167,14 +166,14 @@ Partial Public Class frmAssemblyInterface
                                 ' outside 1 to 12 is listed as missing thread information,
                                 ' provided blnMessage came back True.
                                 If oCAVinfo.CavityTypeForOrifice <> "" Then
-                                    If oCAVinfo.CavityType = "CV" And oCAVinfo.CavityTypeForOrifice = 2 And ((oCAVinfo.OrificeStartIndex <= 0) Or (oCAVinfo.OrificeStartIndex >= 13)) Then
+                                    If oCAVinfo.CavityType = "CV" And oCAVinfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice And ((oCAVinfo.OrificeStartIndex <= 0) Or (oCAVinfo.OrificeStartIndex >= 13)) Then
                                         If blnMessage = True Then
                                             sMessage1 &= oCAVinfo.CompID & vbCrLf
                                         End If
                                     End If
                                 End If
                                 'Add the CAD Models to a Collection
-                                ExprMatchedCompIDColl.Add(sCADName)
+                                CheckedCADModelColl.Add(sCADName)
                             Next
                         End If
                         oCAVinfo = Nothing
@@ -227,7 +226,7 @@ Partial Public Class frmAssemblyInterface
                 Dim sCADModel As String
 
                 'Close the oppend Orifice
-                For Each sCADModel In ExprMatchedCompIDColl
+                For Each sCADModel In CheckedCADModelColl
                     Try
                         oApp.CloseDoc(sCADModel)
                     Catch ex As Exception

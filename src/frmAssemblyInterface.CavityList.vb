@@ -144,11 +144,11 @@ Partial Public Class frmAssemblyInterface
 	''' a row holding "V1". Returns Nothing when no row matches.
 	''' </summary>
 	Private Function GetCompListRowByID(ByVal CompID As String) As DataGridViewRow
-		Dim iCount As DataGridViewRow
+		Dim CompRow As DataGridViewRow
 
-    For Each iCount In datagridCompList.Rows
-			If iCount.Cells(0).Value.ToString.ToLower = CompID.ToLower Then
-				Return iCount
+    For Each CompRow In datagridCompList.Rows
+			If CompRow.Cells(0).Value.ToString.ToLower = CompID.ToLower Then
+				Return CompRow
 			End If
 		Next
 		Return Nothing
@@ -251,7 +251,7 @@ Partial Public Class frmAssemblyInterface
     frmSelectPartFileNew = Nothing
   End Sub
 
-  Private Sub cmdSelectPart_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPartOld.Click
+  Private Sub cmdSelectPartOld_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPartOld.Click
 
     Dim frmSelectPartFileNew As frmSelectPartFileOld
     Dim oFSO As FileSystemObject
@@ -405,13 +405,13 @@ Partial Public Class frmAssemblyInterface
                   ' type 0. It also supplies the start step and cavity name.
                   If GetAttachedOrificeData(oCavData, bOrificeProvided, OrificeStartStep, OrificePortsCount, IsOrificeFromHydraw, OrificeNodeID, OrificeCavityName) Then
                     If bOrificeProvided Then
-                      oCavityInfo.CavityTypeForOrifice = 2
+                      oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice
                     Else
                       If oCavData.IsFootPrint Then
-                        oCavityInfo.CavityTypeForOrifice = 3
+                        oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.UnMergedOrifice
                         oCavityInfo.IsOrificePlug = True
                       Else
-                        oCavityInfo.CavityTypeForOrifice = 0
+                        oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.CVExPortsWithOrifice
                       End If
                     End If
                     If IsOrificeFromHydraw Then
@@ -421,19 +421,19 @@ Partial Public Class frmAssemblyInterface
                     oCavityInfo.MergeOrificeCavityName = OrificeCavityName
                   ElseIf (oCavData.CavityType.ToUpper = "Port".ToUpper Or oCavData.CavityType.ToUpper = "CV".ToUpper) And oCavData.Free1.Trim <> "" Then
 
-                    oCavityInfo.CavityTypeForOrifice = 3
+                    oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.UnMergedOrifice
                     If oCavData.CavityType.ToUpper = "CV".ToUpper And oCavData.Free1.Trim <> "" Then 'Get the orifice start index for a 2 port orifice in a slot CV collar
                       If oCavData.ThreadCircle.Trim <> "" Then
                         oCavityInfo.OrificeStartIndex = oCavData.ThreadCircle
                       End If
-                      oCavityInfo.CavityTypeForOrifice = 2
+                      oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice
                     Else
                       oCavityInfo.OrificeStartIndex = 0
                     End If
 
                     oCavityInfo.IsOrificePlug = True
                   Else
-                    oCavityInfo.CavityTypeForOrifice = 1
+                    oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.CVExPortsWithOutOrifice
                   End If
                   'In case of port set the threading step
                   If oCavData.CavityType.ToUpper = "Port".ToUpper And oCavData.Free1.Trim = "" Then
@@ -604,14 +604,14 @@ NextAction:
           End If
 
           If Not xmlNode1.Attributes.GetNamedItem("CavityName") Is Nothing Then
-            OrificeCavityName = CStr(xmlNode1.Attributes.GetNamedItem("CavityName").Value)
+            OrificeCavityName = xmlNode1.Attributes.GetNamedItem("CavityName").Value
           End If
           ' OrificeNodeID is read only when IsOrificeFromHydraw is True after this child's
           ' attributes are read, which may be a value left from an earlier child or from the
           ' caller.
           If IsOrificeFromHydraw Then 'If orifice is from hydraw then get the merge cavity node id
             If Not xmlNode1.Attributes.GetNamedItem("OrificeNodeID") Is Nothing Then
-              MergedOrificeID = CStr(xmlNode1.Attributes.GetNamedItem("OrificeNodeID").Value)
+              MergedOrificeID = xmlNode1.Attributes.GetNamedItem("OrificeNodeID").Value
             End If
           End If
         Next

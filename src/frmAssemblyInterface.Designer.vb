@@ -49,10 +49,10 @@ Partial Class frmAssemblyInterface
     Friend WithEvents clmCavName As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents clmStatus As System.Windows.Forms.DataGridViewImageColumn
     Friend WithEvents clmUpdateRequired As System.Windows.Forms.DataGridViewCheckBoxColumn
-    Friend WithEvents xPort As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmCavityType As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents CavityTypeForOrifice As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents clmCompIDPart As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents Column3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmPartFile As System.Windows.Forms.DataGridViewTextBoxColumn
 
     Private IsInitialised As Boolean
     Private LocalFormLoaded As Boolean = False

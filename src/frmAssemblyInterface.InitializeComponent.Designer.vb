@@ -33,7 +33,7 @@ Partial Class frmAssemblyInterface
         Me.cmdSelectPart = New System.Windows.Forms.Button()
         Me.datagridPartList = New System.Windows.Forms.DataGridView()
         Me.clmCompIDPart = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.Column3 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmPartFile = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.cmdUp = New System.Windows.Forms.Button()
         Me.cmdDelete = New System.Windows.Forms.Button()
         Me.cmdDown = New System.Windows.Forms.Button()
@@ -43,7 +43,7 @@ Partial Class frmAssemblyInterface
         Me.clmCavName = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.clmStatus = New System.Windows.Forms.DataGridViewImageColumn()
         Me.clmUpdateRequired = New System.Windows.Forms.DataGridViewCheckBoxColumn()
-        Me.xPort = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmCavityType = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.CavityTypeForOrifice = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.OpenSldPrtDialog = New System.Windows.Forms.OpenFileDialog()
         Me.Panel1 = New System.Windows.Forms.Panel()
@@ -235,7 +235,7 @@ Partial Class frmAssemblyInterface
         DataGridViewCellStyle37.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.datagridPartList.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle37
         Me.datagridPartList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.datagridPartList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmCompIDPart, Me.Column3})
+        Me.datagridPartList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmCompIDPart, Me.clmPartFile})
         DataGridViewCellStyle36.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle36.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle36.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -275,16 +275,16 @@ Partial Class frmAssemblyInterface
         Me.clmCompIDPart.Name = "clmCompIDPart"
         Me.clmCompIDPart.ReadOnly = True
         '
-        'Column3
+        'clmPartFile
         '
-        Me.Column3.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
-        Me.Column3.DataPropertyName = "PartFile"
+        Me.clmPartFile.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
+        Me.clmPartFile.DataPropertyName = "PartFile"
         DataGridViewCellStyle34.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle34.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.Column3.DefaultCellStyle = DataGridViewCellStyle34
-        Me.Column3.HeaderText = "CAD Model"
-        Me.Column3.Name = "Column3"
-        Me.Column3.ReadOnly = True
+        Me.clmPartFile.DefaultCellStyle = DataGridViewCellStyle34
+        Me.clmPartFile.HeaderText = "CAD Model"
+        Me.clmPartFile.Name = "clmPartFile"
+        Me.clmPartFile.ReadOnly = True
         '
         'cmdUp
         '
@@ -349,7 +349,7 @@ Partial Class frmAssemblyInterface
         DataGridViewCellStyle40.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.datagridCompList.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle40
         Me.datagridCompList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.datagridCompList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmCompID, Me.clmCavName, Me.clmStatus, Me.clmUpdateRequired, Me.xPort, Me.CavityTypeForOrifice})
+        Me.datagridCompList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmCompID, Me.clmCavName, Me.clmStatus, Me.clmUpdateRequired, Me.clmCavityType, Me.CavityTypeForOrifice})
         DataGridViewCellStyle41.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle41.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle41.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -411,15 +411,15 @@ Partial Class frmAssemblyInterface
         Me.clmUpdateRequired.Visible = False
         Me.clmUpdateRequired.Width = 91
         '
-        'xPort
+        'clmCavityType
         '
-        Me.xPort.HeaderText = "CavityType"
-        Me.xPort.Name = "xPort"
-        Me.xPort.ReadOnly = True
-        Me.xPort.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.xPort.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
-        Me.xPort.Visible = False
-        Me.xPort.Width = 66
+        Me.clmCavityType.HeaderText = "CavityType"
+        Me.clmCavityType.Name = "clmCavityType"
+        Me.clmCavityType.ReadOnly = True
+        Me.clmCavityType.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.clmCavityType.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.clmCavityType.Visible = False
+        Me.clmCavityType.Width = 66
         '
         'CavityTypeForOrifice
         '
