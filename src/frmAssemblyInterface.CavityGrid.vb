@@ -326,7 +326,7 @@ Partial Public Class frmAssemblyInterface
     ''' Handles Click for all six type items. All is re-checked only when every type is checked, and
     ''' the part list is then updated.
     ''' </summary>
-    Private Sub oMenuItemBH_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles oMenuItemFP.Click, oMenuItemCV.Click, oMenuItemPort.Click, oMenuItemXPort.Click, oMenuItemBH.Click, oMenuItemOP.Click
+    Private Sub oMenuItemType_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles oMenuItemFP.Click, oMenuItemCV.Click, oMenuItemPort.Click, oMenuItemXPort.Click, oMenuItemBH.Click, oMenuItemOP.Click
         If Not LocalFormLoaded Then Exit Sub
         oMenuItemAll.Checked = AllTypesSelected()
         UpdateItemsListAsPerTypesSelected()

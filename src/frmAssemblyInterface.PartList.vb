@@ -332,8 +332,8 @@ Partial Public Class frmAssemblyInterface
     End Sub
 
     'Check for Enter key press on form and invoke Assemble button click event.
-    Private Sub From_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        ' KeyPress does not carry a key code, so this relies on From_KeyDown, which fires first
+    Private Sub frmAssemblyInterface_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+        ' KeyPress does not carry a key code, so this relies on the KeyDown handler, which fires first
         ' and stores the key and Shift state.
         If CommonFunctions.KeyPressKeyCode = Keys.Enter Then
             e.Handled = True
@@ -347,8 +347,8 @@ Partial Public Class frmAssemblyInterface
             Me.cmdCancel.PerformClick()
         End If
     End Sub
-    Private Sub From_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' Stored for From_KeyPress to read on the same keystroke.
+    Private Sub frmAssemblyInterface_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        ' Stored for frmAssemblyInterface_KeyPress to read on the same keystroke.
         CommonFunctions.KeyPressKeyCode = e.KeyCode
         CommonFunctions.notShift = Not e.Shift
     End Sub
@@ -526,7 +526,7 @@ Partial Public Class frmAssemblyInterface
         End If
     End Sub
 
-    Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles datagridPartList.CellClick
+    Private Sub datagridPartList_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles datagridPartList.CellClick
         ' Header clicks report RowIndex -1 and are ignored.
         If e.RowIndex > -1 Then
             UpdateButtonsState(e.RowIndex)
