@@ -361,7 +361,7 @@ Partial Public Class frmAssemblyInterface
     Private Sub cmdSelectPart_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectPart.Click
         strSelectedFile = strValve
 
-        Dim bDisplayForm As Boolean
+        Dim bMultipleSelection As Boolean
         Dim sSelectedCompID As String
         Dim frmSelectFile As frmSelectPartFile
         Dim AffectedRows() As DataRow
@@ -390,7 +390,7 @@ Partial Public Class frmAssemblyInterface
 
         'Check how many items are selected from datagridview
         If datagridCompList.SelectedRows.Count = 0 Then Exit Sub
-        bDisplayForm = False
+        bMultipleSelection = False
         sSelectedCompID = ""
         SelectedCavType = ""
 
@@ -405,7 +405,7 @@ Partial Public Class frmAssemblyInterface
         If datagridCompList.SelectedRows.Count > 1 Then
             'if more than one rows are selected then component id = ""
             ' Ask for MD50 option
-            bDisplayForm = True
+            bMultipleSelection = True
         Else
             ' With one component selected, its ID and cavity type are read and its existing rows
             ' are copied in, so the picker shows the current choices.
@@ -424,7 +424,7 @@ Partial Public Class frmAssemblyInterface
         frmSelectFile = New frmSelectPartFile()
 
         frmSelectFile.LibraryPath = strLibPath
-        frmSelectFile.IsMultipleSelection = bDisplayForm
+        frmSelectFile.IsMultipleSelection = bMultipleSelection
         frmSelectFile.SelectedCompID = sSelectedCompID
         frmSelectFile.dtSelectedFiles = dtSelectedFiles
         frmSelectFile.oFrm = Me
@@ -566,21 +566,21 @@ Partial Public Class frmAssemblyInterface
                 Dim selectRow As DataGridViewRow = GetCompListRowByID(tempSelected)
                 Dim index As Integer = selectRow.Index
                 If datagridCompList.Rows(index).Cells(3).Value = False Then
-                    Dim ShowColorUpdate As Boolean
-                    ShowColorUpdate = False
-                    ' ShowColorUpdate becomes True only for a component already assembled with at
+                    Dim SinglePartAssembled As Boolean
+                    SinglePartAssembled = False
+                    ' SinglePartAssembled becomes True only for a component already assembled with at
                     ' most one part file. In that case reordering does not mark it; otherwise it
                     ' is flagged as needing update.
                     If AssembledCompColl.Contains(tempSelected) Then
                         Dim comp As AssembledComponent = AssembledCompColl(tempSelected)
                         If Not comp.PartFiles Is Nothing Then
                             If comp.PartFiles.Count <= 1 Then
-                                ShowColorUpdate = True
+                                SinglePartAssembled = True
                             End If
                         End If
                     End If
 
-                    If Not ShowColorUpdate Then
+                    If Not SinglePartAssembled Then
                         datagridCompList.Rows(index).Cells(2).Value = My.Resources.OKmodified.ToBitmap
                         datagridCompList.Rows(index).Cells(2).ToolTipText = resManager.GetString("Updaterequired")
                         datagridCompList.Rows(index).Cells(3).Value = True
@@ -627,19 +627,19 @@ Partial Public Class frmAssemblyInterface
                 Dim index As Integer = selectRow.Index
                 Try
                     If datagridCompList.Rows(index).Cells(3).Value = False Then
-                        Dim ShowColorUpdate As Boolean
-                        ShowColorUpdate = False
+                        Dim SinglePartAssembled As Boolean
+                        SinglePartAssembled = False
                         ' Uses the same assembled-with-at-most-one-part exemption as cmdUp_Click.
                         If AssembledCompColl.Contains(tempSelected) Then
                             Dim comp As AssembledComponent = AssembledCompColl(tempSelected)
                             If Not comp.PartFiles Is Nothing Then
                                 If comp.PartFiles.Count <= 1 Then
-                                    ShowColorUpdate = True
+                                    SinglePartAssembled = True
                                 End If
                             End If
                         End If
 
-                        If Not ShowColorUpdate Then
+                        If Not SinglePartAssembled Then
                             datagridCompList.Rows(index).Cells(2).Value = My.Resources.OKmodified.ToBitmap
                             datagridCompList.Rows(index).Cells(2).ToolTipText = resManager.GetString("Updaterequired")
                             datagridCompList.Rows(index).Cells(3).Value = True
