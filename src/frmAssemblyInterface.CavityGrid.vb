@@ -17,7 +17,7 @@ Partial Public Class frmAssemblyInterface
     ''' </summary>
     Private Sub datagridCompList_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles datagridCompList.SelectionChanged
         Dim oCompRow As DataGridViewRow
-        Dim oAssyRow As DataGridViewRow
+        Dim oPartRow As DataGridViewRow
         Dim CompIDString As String
         Dim Filtercr As String
         If Not LocalFormLoaded Then Exit Sub
@@ -46,9 +46,9 @@ Partial Public Class frmAssemblyInterface
                 ' In show-all mode the part grid is not narrowed to the selection, so the matching
                 ' part rows are selected in it instead.
                 If ChkShowAll.Checked Then
-                    For Each oAssyRow In datagridPartList.Rows
-                        If oCompRow.Cells(0).Value.ToString = oAssyRow.Cells(0).Value.ToString Then
-                            oAssyRow.Selected = True
+                    For Each oPartRow In datagridPartList.Rows
+                        If oCompRow.Cells(0).Value.ToString = oPartRow.Cells(0).Value.ToString Then
+                            oPartRow.Selected = True
                         End If
                     Next
                 End If
@@ -353,16 +353,16 @@ Partial Public Class frmAssemblyInterface
     ''' </summary>
     Private Sub datagridPartList_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles datagridPartList.CellMouseClick
         Dim CompFileName As String
-        Dim oCavityRow As DataGridViewRow
+        Dim oPartRow As DataGridViewRow
         Dim ComponenetID As String
         Dim PartFileName As String
         Dim oAssembledComponent As Globals.AssembledComponent
 
         ' The selection is cleared once, so the matches of every clicked row stay selected.
         oAssDoc.ClearSelection2(True)
-        For Each oCavityRow In datagridPartList.SelectedRows
-            ComponenetID = oCavityRow.Cells(0).Value.ToString
-            PartFileName = oCavityRow.Cells(1).Value.ToString
+        For Each oPartRow In datagridPartList.SelectedRows
+            ComponenetID = oPartRow.Cells(0).Value.ToString
+            PartFileName = oPartRow.Cells(1).Value.ToString
             If AssembledCompColl.Contains(ComponenetID) Then
                 oAssembledComponent = CType(AssembledCompColl.Item(ComponenetID), Globals.AssembledComponent)
                 For CompFileNameCount As Integer = 0 To oAssembledComponent.PartFiles.Count - 1
