@@ -94,8 +94,7 @@ Partial Public Class frmAssemblyInterface
                 ComponentDataTable.DefaultView.RowFilter = "ComponentID In (" & If(CompIDString = "", "''", CompIDString) & ") And PartFile<>''"
             End If
 
-            Dim dv As DataView = ComponentDataTable.DefaultView
-            datagridPartList.DataSource = dv
+            datagridPartList.DataSource = ComponentDataTable.DefaultView
             Try
                 ' Columns 2 to 4 are hidden after each rebind; the empty Catch ignores the error
                 ' raised when the view has fewer columns.
