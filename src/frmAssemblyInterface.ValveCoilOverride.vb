@@ -86,7 +86,7 @@ Partial Public Class frmAssemblyInterface
                     ' A file that fails to open stops the whole pattern. Components already
                     ' inserted stay in the assembly.
                     If oDocSpec Is Nothing Then
-                        MsgBox(resManager.GetString("UnableToLoadPart") & " " & lStr & " " & resManager.GetString("IntoAssembly"), 64, "MDTools 960")
+                        MsgBox(resManager.GetString("UnableToLoadPart") & " " & lStr & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
                         Exit Function
                     End If
 
@@ -305,7 +305,7 @@ Partial Public Class frmAssemblyInterface
                 oDocSpec = oApp.OpenDoc6(strValveFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
             End If
             If oDocSpec Is Nothing Then
-                MsgBox(resManager.GetString("UnableToLoadPart") & " " & strValveFile & " " & resManager.GetString("IntoAssembly"), 64, "MDTools 960")
+                MsgBox(resManager.GetString("UnableToLoadPart") & " " & strValveFile & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
                 Exit Function
             End If
 
@@ -365,7 +365,7 @@ Partial Public Class frmAssemblyInterface
                     oDocSpec = oApp.OpenDoc6(strCoilFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
                 End If
                 If oDocSpec Is Nothing Then
-                    MsgBox(resManager.GetString("UnableToLoadPart") & " " & strCoilFile & " " & resManager.GetString("IntoAssembly"), 64, "MDTools 960")
+                    MsgBox(resManager.GetString("UnableToLoadPart") & " " & strCoilFile & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
                     Exit Function
                 End If
 
@@ -423,7 +423,7 @@ Partial Public Class frmAssemblyInterface
                     oDocSpec = oApp.OpenDoc6(strOverrideFile, swconst.swDocumentTypes_e.swDocPART, 0, "", ierror, iwarning)
                 End If
                 If oDocSpec Is Nothing Then
-                    MsgBox(resManager.GetString("UnableToLoadPart") & " " & strOverrideFile & " " & resManager.GetString("IntoAssembly"), 64, "MDTools 960")
+                    MsgBox(resManager.GetString("UnableToLoadPart") & " " & strOverrideFile & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
                     Exit Function
                 End If
 
