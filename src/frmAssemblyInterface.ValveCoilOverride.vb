@@ -53,7 +53,7 @@ Partial Public Class frmAssemblyInterface
             ' 1. It is then stored on every inserted component through SaveProperty. An empty
             ' collection throws here and ends in the Catch.
             FPID = oCavInfoColl(1).FootPrintID
-            Dim oCompFirst, oCompSecond As SolidWorks.Interop.sldworks.Component2
+            Dim oCurComp, oPrevComp As SolidWorks.Interop.sldworks.Component2
             Dim oAxis1, oAxis2, oPlane1, oPlane2 As SolidWorks.Interop.sldworks.Entity
             Dim vAxis2, vPlane2 As SolidWorks.Interop.sldworks.Entity
             Dim oDocSpec As SolidWorks.Interop.sldworks.ModelDoc2
@@ -93,12 +93,12 @@ Partial Public Class frmAssemblyInterface
                     ' AddComponent4 needs the document loaded in memory, which is why it was
                     ' opened first. The -1 values are only the initial X, Y, Z position; the mates
                     ' below move the component into place.
-                    oCompFirst = oAssDoc.AddComponent4(lStr, "", -1, -1, -1)
+                    oCurComp = oAssDoc.AddComponent4(lStr, "", -1, -1, -1)
 
                     ' The four entities passed here are the component-side references used in the
                     ' mates below. A False result closes the document, stops the pattern and leaves
                     ' later entries uninserted.
-                    If Not GetPlaneAndAxis(oCompFirst, vAxis, vPlane, oAxis1, oPlane1) Then
+                    If Not GetPlaneAndAxis(oCurComp, vAxis, vPlane, oAxis1, oPlane1) Then
                         oApp.CloseDoc(lStr)
                         Exit Function
                     End If
@@ -111,7 +111,7 @@ Partial Public Class frmAssemblyInterface
 
                     ' Only the first component inserted is mated to the manifold; later entries
                     ' are mated to the component inserted before them.
-                    If oCompSecond Is Nothing Then
+                    If oPrevComp Is Nothing Then
                         If Not vCenter Is Nothing And Not vAxis Is Nothing Then
                             ' Select4 with False replaces the selection and with True appends to
                             ' it, so AddMate3 always receives exactly the pair selected just
@@ -127,7 +127,7 @@ Partial Public Class frmAssemblyInterface
                             ' The alignment is chosen from geometry. IsAxisNormalToLine receives
                             ' both entities with their components' Transform2 values. True gives
                             ' ALIGNED and False gives ANTI_ALIGNED.
-                            If IsAxisNormalToLine(oAxis1, oCompFirst.Transform2, vLine, oMCompont.Transform2) Then
+                            If IsAxisNormalToLine(oAxis1, oCurComp.Transform2, vLine, oMCompont.Transform2) Then
                                 Mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, Errors)
                                 ' When AddMate3 returns error code 5, the mate is passed to
                                 ' ChangeMateForFP with flag 1, the value paired with ALIGNED; the
@@ -155,7 +155,7 @@ Partial Public Class frmAssemblyInterface
                         If Not vFace Is Nothing And Not oPlane1 Is Nothing Then
                             boolstatus = vFace.Select4(False, Nothing)
                             boolstatus = oPlane1.Select4(True, Nothing)
-                            If IsAxisNormalToLine(oPlane1, oCompFirst.Transform2, vFace, oMCompont.Transform2) Then
+                            If IsAxisNormalToLine(oPlane1, oCurComp.Transform2, vFace, oMCompont.Transform2) Then
                                 Mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, Errors)
                                 If Errors = 5 Then
                                     'Redraw Mate
@@ -182,10 +182,10 @@ Partial Public Class frmAssemblyInterface
                         If Not oAxis1 Is Nothing And Not oAxis2 Is Nothing Then
                             boolstatus = oAxis1.Select4(False, Nothing)
                             boolstatus = oAxis2.Select4(True, Nothing)
-                            ' IsAxisNormalToAxis compares the current entity under oCompFirst's
-                            ' transform with the previous one under oCompSecond's. On code 5 this
+                            ' IsAxisNormalToAxis compares the current entity under oCurComp's
+                            ' transform with the previous one under oPrevComp's. On code 5 this
                             ' branch repairs the mate with ChangeMate instead of ChangeMateForFP.
-                            If IsAxisNormalToAxis(oAxis1, oCompFirst.Transform2, oAxis2, oCompSecond.Transform2) Then
+                            If IsAxisNormalToAxis(oAxis1, oCurComp.Transform2, oAxis2, oPrevComp.Transform2) Then
                                 Mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, Errors)
                                 If Errors = 5 Then
                                     'Redraw Mate
@@ -205,7 +205,7 @@ Partial Public Class frmAssemblyInterface
                         If Not oPlane1 Is Nothing And Not oPlane2 Is Nothing Then
                             boolstatus = oPlane1.Select4(False, Nothing)
                             boolstatus = oPlane2.Select4(True, Nothing)
-                            If IsAxisNormalToAxis(oPlane1, oCompFirst.Transform2, oPlane2, oCompSecond.Transform2) Then
+                            If IsAxisNormalToAxis(oPlane1, oCurComp.Transform2, oPlane2, oPrevComp.Transform2) Then
                                 Mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, Errors)
                                 If Errors = 5 Then
                                     'Redraw Mate
@@ -224,7 +224,7 @@ Partial Public Class frmAssemblyInterface
 
                     ' Stores the footprint ID and this entry's list index on the new component,
                     ' together with the application and assembly it belongs to.
-                    SaveProperty(oApp, oAssDoc, oCompFirst, FPID, iCnt)
+                    SaveProperty(oApp, oAssDoc, oCurComp, FPID, iCnt)
                     ' Lets Windows Forms process pending messages between insertions, so the form
                     ' keeps repainting during a long list.
                     System.Windows.Forms.Application.DoEvents()
@@ -235,7 +235,7 @@ Partial Public Class frmAssemblyInterface
                     oPlane2 = oPlane1
                     vPlane2 = vPlane
                     vAxis2 = vAxis
-                    oCompSecond = oCompFirst
+                    oPrevComp = oCurComp
                 End If
             Next iCnt
             System.Windows.Forms.Application.DoEvents()
