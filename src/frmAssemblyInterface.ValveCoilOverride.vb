@@ -69,37 +69,37 @@ Partial Public Class frmAssemblyInterface
             ' Each non-empty path becomes one component. Example with three paths: the first valve
             ' is mated to the manifold, the second to the first, and the third to the second.
             For iCnt As Integer = LBound(strValveList) To UBound(strValveList)
-                Dim lStr As String
-                lStr = strValveList(iCnt)
+                Dim strValveFilePath As String
+                strValveFilePath = strValveList(iCnt)
 
                 ' Empty entries are skipped and do not update the previous-valve variables, so the
                 ' next valve is mated to the last one actually inserted.
-                If Not lStr = String.Empty Then
+                If Not strValveFilePath = String.Empty Then
                     ' The file's extension is compared with SLDASM ignoring case, and anything
                     ' else is opened as a part. Example: "Valve.SLDASM" and "Valve.sldasm" open as
                     ' assemblies, even in a folder whose name holds a dot.
-                    If lStr.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
-                        oDocSpec = oApp.OpenDoc6(lStr, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", Errors, Warnings)
+                    If strValveFilePath.EndsWith(".SLDASM", StringComparison.OrdinalIgnoreCase) Then
+                        oDocSpec = oApp.OpenDoc6(strValveFilePath, swconst.swDocumentTypes_e.swDocASSEMBLY, 0, "", Errors, Warnings)
                     Else
-                        oDocSpec = oApp.OpenDoc6(lStr, swconst.swDocumentTypes_e.swDocPART, 0, "", Errors, Warnings)
+                        oDocSpec = oApp.OpenDoc6(strValveFilePath, swconst.swDocumentTypes_e.swDocPART, 0, "", Errors, Warnings)
                     End If
                     ' A file that fails to open stops the whole pattern. Components already
                     ' inserted stay in the assembly.
                     If oDocSpec Is Nothing Then
-                        MsgBox(resManager.GetString("UnableToLoadPart") & " " & lStr & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
+                        MsgBox(resManager.GetString("UnableToLoadPart") & " " & strValveFilePath & " " & resManager.GetString("IntoAssembly"), vbInformation, "MDTools 960")
                         Exit Function
                     End If
 
                     ' AddComponent4 needs the document loaded in memory, which is why it was
                     ' opened first. The -1 values are only the initial X, Y, Z position; the mates
                     ' below move the component into place.
-                    oCurComp = oAssDoc.AddComponent4(lStr, "", -1, -1, -1)
+                    oCurComp = oAssDoc.AddComponent4(strValveFilePath, "", -1, -1, -1)
 
                     ' The four entities passed here are the component-side references used in the
                     ' mates below. A False result closes the document, stops the pattern and leaves
                     ' later entries uninserted.
                     If Not GetPlaneAndAxis(oCurComp, vAxis, vPlane, oAxis1, oPlane1) Then
-                        oApp.CloseDoc(lStr)
+                        oApp.CloseDoc(strValveFilePath)
                         Exit Function
                     End If
 
@@ -107,7 +107,7 @@ Partial Public Class frmAssemblyInterface
                     ' closed once its references are taken, and the component remains in the
                     ' assembly.
                     oAssDoc.ClearSelection2(True)
-                    oApp.CloseDoc(lStr)
+                    oApp.CloseDoc(strValveFilePath)
 
                     ' Only the first component inserted is mated to the manifold; later entries
                     ' are mated to the component inserted before them.
