@@ -86,14 +86,14 @@ Partial Public Class frmAssemblyInterface
                 swBoreTransform = CObj(oBorePlane).GetSpecificFeature2().Transform
                 oBoreAxis = oBoreAxis.MultiplyTransform(swBoreTransform)
 
-                Dim oValveData As CavityData
+                Dim oCavityData As CavityData
                 ' Reads the cavity geometry from the manifold's model in meters. If preparing or
                 ' reading the axis fails, the plug keeps its insert orientation but is still
                 ' mated.
-                oValveData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
+                oCavityData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
                 Dim swCavityAxis As MathVector
                 ' AndAlso makes CavityAxis run only after PrepareCavityForRead succeeds.
-                If oValveData.PrepareCavityForRead AndAlso oValveData.CavityAxis(swCavityAxis) Then
+                If oCavityData.PrepareCavityForRead AndAlso oCavityData.CavityAxis(swCavityAxis) Then
                     Dim swComponentToCavityTransform As MathTransform
                     ' The bore normal is the source and the cavity axis the target, so the
                     ' rotation carries the plug onto the cavity direction.
@@ -237,10 +237,10 @@ Partial Public Class frmAssemblyInterface
                 swBoreTransform = CObj(oBorePlane).GetSpecificFeature2().Transform
                 oBoreAxis = oBoreAxis.MultiplyTransform(swBoreTransform)
 
-                Dim oValveData As CavityData
-                oValveData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
+                Dim oCavityData As CavityData
+                oCavityData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
                 Dim swCavityAxis As MathVector
-                If oValveData.PrepareCavityForRead AndAlso oValveData.CavityAxis(swCavityAxis) Then
+                If oCavityData.PrepareCavityForRead AndAlso oCavityData.CavityAxis(swCavityAxis) Then
                     Dim swComponentToCavityTransform As MathTransform
                     swComponentToCavityTransform = GetTransformationMatrix(oBoreAxis, swCavityAxis)
                     oCompOcc.Transform2 = swComponentToCavityTransform
