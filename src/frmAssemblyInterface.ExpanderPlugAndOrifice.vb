@@ -408,7 +408,6 @@ Partial Public Class frmAssemblyInterface
     Private Function GetEdgeOfPlugToConstraint(ByRef oCompOcc As Component2, ByRef oPlugEdge As Entity, ByRef oBottomPlane As Entity) As Boolean
         Try
             Dim oAttribute As SolidWorks.Interop.sldworks.Attribute
-            Dim oAttribEntity As Entity
             Dim oParameter As Parameter
             Dim swFeat As Feature
             ' Feature names and parameter values are compared exactly, so plug files must use
@@ -432,8 +431,7 @@ Partial Public Class frmAssemblyInterface
                     oParameter = oAttribute.GetParameter("REFFEATUREID")
                     If Not oParameter Is Nothing Then
                         If oParameter.GetStringValue() = "PLUGEDGE" Then
-                            oAttribEntity = oAttribute.GetEntity2
-                            oPlugEdge = oAttribEntity
+                            oPlugEdge = oAttribute.GetEntity2
                             GetEdgeOfPlugToConstraint = True
                         End If
                     End If
@@ -442,7 +440,6 @@ Partial Public Class frmAssemblyInterface
             oAttribute = Nothing
             oParameter = Nothing
             swFeat = Nothing
-            oAttribEntity = Nothing
         Catch ex As Exception
             ' Errors are shown and the function returns False, so the caller's own "could not
             ' locate" message follows as well.
