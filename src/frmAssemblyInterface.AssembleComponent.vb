@@ -278,11 +278,11 @@ Partial Public Class frmAssemblyInterface
     Private Function AssembleValvesWithSpotFaceOfCavity(ByVal oComponent As Component2, ByVal oCavInfo As CavityInfo, ByVal strValveList As String()) As Boolean
         Dim Success As Boolean, bRet As Boolean
         Dim swSelData As SelectData, swSelMgr As SelectionMgr
-        Dim oFirstValveMateAxis As Entity, oCylinderAxis As SketchSegment, oCylinderAxisRef As Entity, oFirstValveMatePlane As Entity, oPlaneRef As Entity, oCavEdge As Entity, oFirstCavEdge As Entity, oValveEdge As Entity
+        Dim oFirstValveMateAxis As Entity, oCylinderAxis As SketchSegment, oCylinderAxisRef As Entity, oFirstValveMatePlane As Entity, oPlaneRef As Entity, oValveAxis2 As Entity, oPrevTopPlane As Entity, oValveTopPlane As Entity
         Dim errcode As Integer
         Dim swMate As Mate2
         Dim oCompValveToAssemble As Component2, oPrevComp As Component2
-        Dim oCavEdgeRef As Entity, oCavityEdge As Entity
+        Dim oValveAxis1 As Entity, oPrevValveAxis1 As Entity
         Dim swModelDoc As ModelDoc2
         Dim warnings As Integer
 
@@ -308,8 +308,8 @@ Partial Public Class frmAssemblyInterface
             End If
             'Iterate through Component List
             oPlaneRef = Nothing
-            oFirstCavEdge = Nothing
-            oCavityEdge = Nothing
+            oPrevTopPlane = Nothing
+            oPrevValveAxis1 = Nothing
             oFirstValveMateAxis = Nothing
             ' Only the first valve placed gets the cavity mates; empty entries before it are
             ' skipped, and each later valve is chained to the one placed before it.
@@ -346,7 +346,7 @@ Partial Public Class frmAssemblyInterface
                         'Adding a component sometimes fails because the file cannot be opened; opening the file before adding the component prevents this.
 
                         'Gets coil Planes
-                        If Not GetPlaneAndAxis(oCompValveToAssemble, oFirstValveMatePlane, oValveEdge, oCavEdgeRef, oCavEdge) Then
+                        If Not GetPlaneAndAxis(oCompValveToAssemble, oFirstValveMatePlane, oValveTopPlane, oValveAxis1, oValveAxis2) Then
                             oApp.CloseDoc(strValveFilePath)
                             Exit Function
                         End If
@@ -372,14 +372,14 @@ Partial Public Class frmAssemblyInterface
 
 
                             'Add Mate
-                            If Not (oCylinderAxis Is Nothing) And Not (oCavEdgeRef Is Nothing) Then
+                            If Not (oCylinderAxis Is Nothing) And Not (oValveAxis1 Is Nothing) Then
                                 bRet = oCylinderAxis.Select4(False, swSelData)
-                                bRet = oCavEdgeRef.Select4(True, swSelData)
+                                bRet = oValveAxis1.Select4(True, swSelData)
 
                                 ' The check uses each entity's own component transform; True
                                 ' gives an ALIGNED coincident mate and False gives
                                 ' ANTI_ALIGNED.
-                                If IsAxisNormalToLine(oCavEdgeRef, oCompValveToAssemble.Transform2, oCylinderAxis, oComponent.Transform2) Then
+                                If IsAxisNormalToLine(oValveAxis1, oCompValveToAssemble.Transform2, oCylinderAxis, oComponent.Transform2) Then
 
                                     swMate = oAssDoc.AddMate3(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED, _
                                                           False, 0, 0, 0, 0, 0, 0, 0, 0, False, errcode)
@@ -389,7 +389,7 @@ Partial Public Class frmAssemblyInterface
                                     ' here, and ChangeMateforCylAxis with 0 in the
                                     ' anti-aligned branch.
                                     If errcode = 5 Then
-                                        ChangeMate(swMate, 1, oCylinderAxis, oCavEdgeRef)
+                                        ChangeMate(swMate, 1, oCylinderAxis, oValveAxis1)
                                     End If
                                 Else
 
@@ -397,7 +397,7 @@ Partial Public Class frmAssemblyInterface
                                                           False, 0, 0, 0, 0, 0, 0, 0, 0, False, errcode)
 
                                     If errcode = 5 Then
-                                        ChangeMateforCylAxis(swMate, 0, oCylinderAxis, oCavEdgeRef)
+                                        ChangeMateforCylAxis(swMate, 0, oCylinderAxis, oValveAxis1)
                                     End If
 
 
@@ -408,10 +408,10 @@ Partial Public Class frmAssemblyInterface
 
 
                             'Add Mate
-                            If Not (oFirstValveMatePlane Is Nothing) And Not (oFirstCavEdge Is Nothing) Then
+                            If Not (oFirstValveMatePlane Is Nothing) And Not (oPrevTopPlane Is Nothing) Then
                                 ' Later valves stack on the previous one: the previous valve's
-                                ' oValveEdge is mated to this valve's plane, anti-aligned.
-                                bRet = oFirstCavEdge.Select4(False, swSelData)
+                                ' oValveTopPlane is mated to this valve's plane, anti-aligned.
+                                bRet = oPrevTopPlane.Select4(False, swSelData)
                                 bRet = oFirstValveMatePlane.Select4(True, swSelData)
 
                                 swMate = oAssDoc.AddMate3(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignANTI_ALIGNED, _
@@ -420,20 +420,20 @@ Partial Public Class frmAssemblyInterface
                             End If
 
                             'Add Mate
-                            If Not (oCavEdgeRef Is Nothing) And Not (oCavityEdge Is Nothing) Then
+                            If Not (oValveAxis1 Is Nothing) And Not (oPrevValveAxis1 Is Nothing) Then
 
-                                bRet = oCavEdgeRef.Select4(False, swSelData)
-                                bRet = oCavityEdge.Select4(True, swSelData)
+                                bRet = oValveAxis1.Select4(False, swSelData)
+                                bRet = oPrevValveAxis1.Select4(True, swSelData)
 
-                                ' oCavityEdge came from the previous valve, so that valve's
+                                ' oPrevValveAxis1 came from the previous valve, so that valve's
                                 ' transform is passed alongside it.
-                                If IsAxisNormalToAxis(oCavEdgeRef, oCompValveToAssemble.Transform2, oCavityEdge, oPrevComp.Transform2) Then
+                                If IsAxisNormalToAxis(oValveAxis1, oCompValveToAssemble.Transform2, oPrevValveAxis1, oPrevComp.Transform2) Then
 
                                     swMate = oAssDoc.AddMate3(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED, _
                                                             False, 0, 0, 0, 0, 0, 0, 0, 0, False, errcode)
 
                                     If errcode = 5 Then
-                                        ChangeMate(swMate, 1, oCavEdgeRef, oCavityEdge)
+                                        ChangeMate(swMate, 1, oValveAxis1, oPrevValveAxis1)
                                     End If
 
                                 Else
@@ -442,7 +442,7 @@ Partial Public Class frmAssemblyInterface
                                                                    False, 0, 0, 0, 0, 0, 0, 0, 0, False, errcode)
 
                                     If errcode = 5 Then
-                                        ChangeMate(swMate, 0, oCavEdgeRef, oCavityEdge)
+                                        ChangeMate(swMate, 0, oValveAxis1, oPrevValveAxis1)
                                     End If
 
                                 End If
@@ -457,9 +457,9 @@ Partial Public Class frmAssemblyInterface
 
                         ' Carries this valve's edge and plane references forward, so the next
                         ' iteration mates to this valve instead of the cavity.
-                        oCavityEdge = oCavEdgeRef
-                        oFirstValveMateAxis = oCavEdge
-                        oFirstCavEdge = oValveEdge
+                        oPrevValveAxis1 = oValveAxis1
+                        oFirstValveMateAxis = oValveAxis2
+                        oPrevTopPlane = oValveTopPlane
                         oPlaneRef = oFirstValveMatePlane
                         oPrevComp = oCompValveToAssemble
                     End If
@@ -480,9 +480,9 @@ Partial Public Class frmAssemblyInterface
             oCompValveToAssemble = Nothing
             swModelDoc = Nothing
             oFirstValveMatePlane = Nothing
-            oValveEdge = Nothing
-            oCavEdgeRef = Nothing
-            oCavEdge = Nothing
+            oValveTopPlane = Nothing
+            oValveAxis1 = Nothing
+            oValveAxis2 = Nothing
 
             swMate = Nothing
 
