@@ -86,14 +86,14 @@ Partial Public Class frmAssemblyInterface
                 swBoreTransform = CObj(oBorePlane).GetSpecificFeature2().Transform
                 oBoreAxis = oBoreAxis.MultiplyTransform(swBoreTransform)
 
-                Dim oValveData As CavityData
+                Dim oCavityData As CavityData
                 ' Reads the cavity geometry from the manifold's model in meters. If preparing or
                 ' reading the axis fails, the plug keeps its insert orientation but is still
                 ' mated.
-                oValveData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
+                oCavityData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
                 Dim swCavityAxis As MathVector
                 ' AndAlso makes CavityAxis run only after PrepareCavityForRead succeeds.
-                If oValveData.PrepareCavityForRead AndAlso oValveData.CavityAxis(swCavityAxis) Then
+                If oCavityData.PrepareCavityForRead AndAlso oCavityData.CavityAxis(swCavityAxis) Then
                     Dim swComponentToCavityTransform As MathTransform
                     ' The bore normal is the source and the cavity axis the target, so the
                     ' rotation carries the plug onto the cavity direction.
@@ -237,10 +237,10 @@ Partial Public Class frmAssemblyInterface
                 swBoreTransform = CObj(oBorePlane).GetSpecificFeature2().Transform
                 oBoreAxis = oBoreAxis.MultiplyTransform(swBoreTransform)
 
-                Dim oValveData As CavityData
-                oValveData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
+                Dim oCavityData As CavityData
+                oCavityData = New CavityData(oApp, oCavityInfo.Cavity, oManiComponent.GetModelDoc2, swLengthUnit_e.swMETER)
                 Dim swCavityAxis As MathVector
-                If oValveData.PrepareCavityForRead AndAlso oValveData.CavityAxis(swCavityAxis) Then
+                If oCavityData.PrepareCavityForRead AndAlso oCavityData.CavityAxis(swCavityAxis) Then
                     Dim swComponentToCavityTransform As MathTransform
                     swComponentToCavityTransform = GetTransformationMatrix(oBoreAxis, swCavityAxis)
                     oCompOcc.Transform2 = swComponentToCavityTransform
@@ -408,7 +408,6 @@ Partial Public Class frmAssemblyInterface
     Private Function GetEdgeOfPlugToConstraint(ByRef oCompOcc As Component2, ByRef oPlugEdge As Entity, ByRef oBottomPlane As Entity) As Boolean
         Try
             Dim oAttribute As SolidWorks.Interop.sldworks.Attribute
-            Dim oAttribEntity As Entity
             Dim oParameter As Parameter
             Dim swFeat As Feature
             ' Feature names and parameter values are compared exactly, so plug files must use
@@ -432,8 +431,7 @@ Partial Public Class frmAssemblyInterface
                     oParameter = oAttribute.GetParameter("REFFEATUREID")
                     If Not oParameter Is Nothing Then
                         If oParameter.GetStringValue() = "PLUGEDGE" Then
-                            oAttribEntity = oAttribute.GetEntity2
-                            oPlugEdge = oAttribEntity
+                            oPlugEdge = oAttribute.GetEntity2
                             GetEdgeOfPlugToConstraint = True
                         End If
                     End If
@@ -442,7 +440,6 @@ Partial Public Class frmAssemblyInterface
             oAttribute = Nothing
             oParameter = Nothing
             swFeat = Nothing
-            oAttribEntity = Nothing
         Catch ex As Exception
             ' Errors are shown and the function returns False, so the caller's own "could not
             ' locate" message follows as well.
