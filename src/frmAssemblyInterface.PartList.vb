@@ -358,7 +358,7 @@ Partial Public Class frmAssemblyInterface
         Me.Focus()
     End Sub
   
-    Private Sub cmdSelectPart_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectPart.Click
+    Private Sub cmdSelectPart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectPart.Click
         strSelectedFile = strValve
 
         Dim bMultipleSelection As Boolean
