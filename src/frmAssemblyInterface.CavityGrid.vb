@@ -262,9 +262,9 @@ Partial Public Class frmAssemblyInterface
                 If PartFileName.ToLower.EndsWith("SLDASM".ToLower) Then
                     ' The file is opened silently first so that it is already loaded when
                     ' AddComponent4 adds it.
-                    oApp.OpenDocSilent(PartFileName, 2, ret)     ''swDocASSEMBLY
+                    oApp.OpenDocSilent(PartFileName, swDocumentTypes_e.swDocASSEMBLY, ret)
                 Else
-                    oApp.OpenDocSilent(PartFileName, 1, ret)     ''swDocPART
+                    oApp.OpenDocSilent(PartFileName, swDocumentTypes_e.swDocPART, ret)
                 End If
 
                 oAssDoc.AddComponent4(OpenSldPrtDialog.FileName, "", -1, -1, -1)

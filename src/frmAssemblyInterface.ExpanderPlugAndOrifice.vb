@@ -166,7 +166,7 @@ Partial Public Class frmAssemblyInterface
             Dim orificestartstep As Short = 0 'flag for getting cavity details of orifice startstep
             ' A CV cavity of orifice type 2 with no start index gets no plug: the function leaves
             ' quietly with False and no message. Discs are never skipped here.
-            If (oCavityInfo.CavityType = "CV") And (oCavityInfo.CavityTypeForOrifice = 2) And (oCavityInfo.OrificeStartIndex <= 0) And Not IsOrificeDisc Then
+            If (oCavityInfo.CavityType = "CV") And (oCavityInfo.CavityTypeForOrifice = CavityTypeOrifice.TwoPortOrifice) And (oCavityInfo.OrificeStartIndex <= 0) And Not IsOrificeDisc Then
                 Exit Try
             End If
             'If orifice is present and we need to use the coordinates of startstep
