@@ -181,7 +181,7 @@ Partial Public Class frmAssemblyInterface
   End Sub
 
   Private Sub AssembleCoil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AssembleCoil.Click
-    Dim frmSelectPartFileNew As frmSelectPartFileOld
+    Dim frmSelectFileOld As frmSelectPartFileOld
     Dim oFSO As FileSystemObject
 
     ' strSelectedFile is seeded with the current coil file and read back after the dialog closes.
@@ -210,16 +210,16 @@ Partial Public Class frmAssemblyInterface
 
     ' The picker is built on the library folder and gets the SolidWorks application object before
     ' it is shown modally.
-    frmSelectPartFileNew = New frmSelectPartFileOld(strLibPath)
-    frmSelectPartFileNew.oApp = oApp
-    frmSelectPartFileNew.ShowDialog(Me)
+    frmSelectFileOld = New frmSelectPartFileOld(strLibPath)
+    frmSelectFileOld.oApp = oApp
+    frmSelectFileOld.ShowDialog(Me)
     strCoil = strSelectedFile
-    frmSelectPartFileNew.Dispose()
-    frmSelectPartFileNew = Nothing
+    frmSelectFileOld.Dispose()
+    frmSelectFileOld = Nothing
   End Sub
 
   Private Sub cmdOVerride_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOVerride.Click
-    Dim frmSelectPartFileNew As frmSelectPartFileOld
+    Dim frmSelectFileOld As frmSelectPartFileOld
     Dim oFSO As FileSystemObject
 
     ' Uses the same shared strSelectedFile exchange as the coil button, here for the override
@@ -243,17 +243,17 @@ Partial Public Class frmAssemblyInterface
     End If
     ' Processes pending window messages before the modal picker is built and shown.
     Application.DoEvents()
-    frmSelectPartFileNew = New frmSelectPartFileOld(strLibPath)
-    frmSelectPartFileNew.oApp = oApp
-    frmSelectPartFileNew.ShowDialog(Me)
+    frmSelectFileOld = New frmSelectPartFileOld(strLibPath)
+    frmSelectFileOld.oApp = oApp
+    frmSelectFileOld.ShowDialog(Me)
     strOverride = strSelectedFile
-    frmSelectPartFileNew.Dispose()
-    frmSelectPartFileNew = Nothing
+    frmSelectFileOld.Dispose()
+    frmSelectFileOld = Nothing
   End Sub
 
   Private Sub cmdSelectPartOld_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPartOld.Click
 
-    Dim frmSelectPartFileNew As frmSelectPartFileOld
+    Dim frmSelectFileOld As frmSelectPartFileOld
     Dim oFSO As FileSystemObject
 
     ' Uses the same shared strSelectedFile exchange, here for the valve file. The checks below
@@ -279,12 +279,12 @@ Partial Public Class frmAssemblyInterface
       oFSO = Nothing
     End If
 
-    frmSelectPartFileNew = New frmSelectPartFileOld(strLibPath)
-    frmSelectPartFileNew.oApp = oApp
-    frmSelectPartFileNew.ShowDialog(Me)
+    frmSelectFileOld = New frmSelectPartFileOld(strLibPath)
+    frmSelectFileOld.oApp = oApp
+    frmSelectFileOld.ShowDialog(Me)
     strValve = strSelectedFile
-    frmSelectPartFileNew.Dispose()
-    frmSelectPartFileNew = Nothing
+    frmSelectFileOld.Dispose()
+    frmSelectFileOld = Nothing
   End Sub
 #End Region
 

@@ -22,12 +22,12 @@ Partial Public Class frmAssemblyInterface
         Me.Width = My.Settings.AssyInterfaceDlgW
         Me.Height = My.Settings.AssyInterfaceDlgH
 
-        Dim oCavity As SolidWorks.Interop.sldworks.Component2
+        Dim oComponent As SolidWorks.Interop.sldworks.Component2
         Dim isFound As Boolean
         Dim ix As Integer
-        Dim tmpList As Collection
+        Dim missingPartFiles As Collection
         Dim m As String
-        Dim oManifoldLibObj As Object
+        Dim oMaterialValues As Object
         Dim tmpStr As String
 
 
@@ -77,10 +77,10 @@ Partial Public Class frmAssemblyInterface
             ' The first component for which GetCavList returns True is taken as the manifold;
             ' oCavInfoList is passed in and is what the later loop reads as the cavity list.
             For I = LBound(oAssCompsArr) To UBound(oAssCompsArr) 'Get list of cavity pattren
-                oCavity = oAssCompsArr(I)
-                isFound = GetCavList(oCavInfoList, oCavity, False)
+                oComponent = oAssCompsArr(I)
+                isFound = GetCavList(oCavInfoList, oComponent, False)
                 If isFound = True Then
-                    oManifoldComp = oCavity
+                    oManifoldComp = oComponent
                     Exit For
                 End If
             Next
@@ -102,10 +102,10 @@ Partial Public Class frmAssemblyInterface
                     Exit Sub
                 End If
                 For I = LBound(oAssCompsArr) To UBound(oAssCompsArr) 'Get list of cavity pattren
-                    oCavity = oAssCompsArr(I)
-                    isFound = GetCavList(oCavInfoList, oCavity, False)
+                    oComponent = oAssCompsArr(I)
+                    isFound = GetCavList(oCavInfoList, oComponent, False)
                     If isFound = True Then
-                        oManifoldComp = oCavity
+                        oManifoldComp = oComponent
                         Exit For
                     End If
                 Next
@@ -157,10 +157,10 @@ Partial Public Class frmAssemblyInterface
             If oManifoldComp Is Nothing = False Then 'Get manifold color assigned from HyDraw and apply it to the CAD Model.
                 ' The component's own material values are used when present; otherwise the values
                 ' come from its model document.
-                oManifoldLibObj = oManifoldComp.MaterialPropertyValues
-                If IsNothing(oManifoldLibObj) Then
+                oMaterialValues = oManifoldComp.MaterialPropertyValues
+                If IsNothing(oMaterialValues) Then
                     oManifoldCompModeldoc = oManifoldComp.GetModelDoc
-                    oManifoldLibObj = oManifoldCompModeldoc.MaterialPropertyValues
+                    oMaterialValues = oManifoldCompModeldoc.MaterialPropertyValues
                     oManifoldCompModeldoc = Nothing
                 End If
 
@@ -169,18 +169,18 @@ Partial Public Class frmAssemblyInterface
                 ' into the shared array. It applies them with element 7, the transparency, forced
                 ' to 0 so the manifold shows opaque. It then writes the original element 7 back
                 ' into the array so later users of the array see the manifold's own value.
-                dManifoldMaterialProps(0) = oManifoldLibObj(0)
-                dManifoldMaterialProps(1) = oManifoldLibObj(1)
-                dManifoldMaterialProps(2) = oManifoldLibObj(2)
-                dManifoldMaterialProps(3) = oManifoldLibObj(3)
-                dManifoldMaterialProps(4) = oManifoldLibObj(4)
-                dManifoldMaterialProps(5) = oManifoldLibObj(5)
-                dManifoldMaterialProps(6) = oManifoldLibObj(6)
+                dManifoldMaterialProps(0) = oMaterialValues(0)
+                dManifoldMaterialProps(1) = oMaterialValues(1)
+                dManifoldMaterialProps(2) = oMaterialValues(2)
+                dManifoldMaterialProps(3) = oMaterialValues(3)
+                dManifoldMaterialProps(4) = oMaterialValues(4)
+                dManifoldMaterialProps(5) = oMaterialValues(5)
+                dManifoldMaterialProps(6) = oMaterialValues(6)
                 dManifoldMaterialProps(7) = 0
-                dManifoldMaterialProps(8) = oManifoldLibObj(8)
+                dManifoldMaterialProps(8) = oMaterialValues(8)
 
                 oManifoldComp.MaterialPropertyValues = dManifoldMaterialProps
-                dManifoldMaterialProps(7) = oManifoldLibObj(7)
+                dManifoldMaterialProps(7) = oMaterialValues(7)
                 oAssDoc.GraphicsRedraw2()
             End If
 
@@ -198,7 +198,7 @@ Partial Public Class frmAssemblyInterface
             AssembledCompColl = GetExistingAssembledComponents(oApp, oAssDoc, oManifoldComp, GUIDCavityColl, InvalidCompColl) 'Fetch assembled component path.Show model in Grid.Set Assembly Status.
             ' Collects every part file path that could not be found, for the single report shown
             ' after the loop.
-            tmpList = New Collection
+            missingPartFiles = New Collection
             ' Count is read once, so the orifice entries appended to oCavInfoList inside the loop
             ' are not visited by it.
             Dim iCavcount As Short = oCavInfoList.Count
@@ -303,7 +303,7 @@ Partial Public Class frmAssemblyInterface
                                     ComponentDataTable.Rows(LastIndex).Item(4) = opRowItems(5)
                                     LastIndex += 1
                                 Else
-                                    tmpList.Add(opPath.Path)
+                                    missingPartFiles.Add(opPath.Path)
                                 End If
                             Next
                         End If
@@ -398,7 +398,7 @@ Partial Public Class frmAssemblyInterface
                                                 Else
                                                     ' Only paths found in neither place are reported as
                                                     ' missing.
-                                                    tmpList.Add(oStoredCADFilePathArr(ix))
+                                                    missingPartFiles.Add(oStoredCADFilePathArr(ix))
                                                 End If
                                             End If
                                         End If
@@ -419,7 +419,7 @@ Partial Public Class frmAssemblyInterface
                     ' A footprint's own cavity with orifice type 3 gets a second grid row for its
                     ' orifice, with ID "CompID-PortApplicationName" and category 7.
                     ' CheckCADModelExists fills in the row's status and files and adds missing
-                    ' paths to tmpList.
+                    ' paths to missingPartFiles.
                     If oCavInfoList.Item(I).IsFootPrint = True AndAlso oCavInfoList.Item(I).CavityID = oCavInfoList.Item(I).FootPrintID Then
                         If Not oCavInfoList.Item(I).CavityTypeForOrifice.Trim = "" Then
                             If CDbl(oCavInfoList.Item(I).CavityTypeForOrifice) = CavityTypeOrifice.UnMergedOrifice Then
@@ -430,7 +430,7 @@ Partial Public Class frmAssemblyInterface
                                 opRowItems(4) = 7
                                 opRowItems(5) = oCavInfoList.Item(I).CavityTypeForOrifice
                                 StatusString = ""
-                                CheckCADModelExists(opRowItems(0), oCavInfoList.Item(I), opRowItems, StatusString, tmpList)
+                                CheckCADModelExists(opRowItems(0), oCavInfoList.Item(I), opRowItems, StatusString, missingPartFiles)
                                 ' The same cavity info is stored again under the composite row ID,
                                 ' so lookups by that grid ID find it; the loop bound set before
                                 ' the loop keeps this entry from being revisited.
@@ -457,9 +457,9 @@ Partial Public Class frmAssemblyInterface
 
             ' All missing part files are reported in one message, one path per line, after the
             ' header text.
-            If tmpList.Count > 0 Then
+            If missingPartFiles.Count > 0 Then
                 tmpStr = resManager.GetString("Followingpartfilesdonotexist") & vbCrLf
-                For Each m In tmpList
+                For Each m In missingPartFiles
                     tmpStr = tmpStr & vbCrLf & m
                 Next
                 MsgBox(tmpStr, MsgBoxStyle.Critical, "MDTools 960")
