@@ -275,14 +275,14 @@ Partial Public Class frmAssemblyInterface
             Dim ierror As Integer
             Dim iwarning As Integer
             Dim swselection As SolidWorks.Interop.sldworks.SelectionMgr
-            Dim oComponent1 As SolidWorks.Interop.sldworks.Component2
+            Dim oValveComp As SolidWorks.Interop.sldworks.Component2
             Dim oAxis1, oAxis2, oAxis3, oAxis4, oAxis5, oAxis6 As SolidWorks.Interop.sldworks.Entity
             Dim oCenter1, oCenter2, oCenter3, oCenter4, oCenter5, oCenter6 As SolidWorks.Interop.sldworks.Entity
             Dim oSkSegment As SolidWorks.Interop.sldworks.SketchSegment
             Dim mate2 As SolidWorks.Interop.sldworks.Mate2
             Dim oSpotCenter As SolidWorks.Interop.sldworks.Entity
-            Dim oComponent2 As SolidWorks.Interop.sldworks.Component2
-            Dim oComponent2A As SolidWorks.Interop.sldworks.Component2
+            Dim oOverrideComp As SolidWorks.Interop.sldworks.Component2
+            Dim oCoilComp As SolidWorks.Interop.sldworks.Component2
             Dim oDocSpec As SolidWorks.Interop.sldworks.ModelDoc2
 
             ' vEntity is a selection data object with Mark 1. It is passed to every Select4 call
@@ -313,12 +313,12 @@ Partial Public Class frmAssemblyInterface
             ' before AddComponent4 inserts the valve.
             oAssDoc = oApp.ActivateDoc2(oAssDoc.GetTitle, True, ierror)
 
-            oComponent1 = oAssDoc.AddComponent4(strValveFile, "", -1, -1, -1)
+            oValveComp = oAssDoc.AddComponent4(strValveFile, "", -1, -1, -1)
 
             ' oAxis2 and oCenter2 are the valve's first pair of references, and oAxis3 and
             ' oCenter3 its second. oCenter2 later anchors the coil or override, and oAxis3 later
             ' sets their rotation.
-            If Not GetPlaneAndAxis(oComponent1, oAxis2, oCenter2, oAxis3, oCenter3) Then
+            If Not GetPlaneAndAxis(oValveComp, oAxis2, oCenter2, oAxis3, oCenter3) Then
                 oApp.CloseDoc(strValveFile)
                 Exit Function
             End If
@@ -340,7 +340,7 @@ Partial Public Class frmAssemblyInterface
                 ' alignment taken from IsAxisNormalToLine in assembly space. On code 5, the
                 ' ALIGNED case calls ChangeMate with 1 and the ANTI_ALIGNED case calls
                 ' ChangeMateforCylAxis with 0.
-                If IsAxisNormalToLine(oAxis3, oComponent1.Transform2, oSkSegment, oComponent.Transform2) Then
+                If IsAxisNormalToLine(oAxis3, oValveComp.Transform2, oSkSegment, oComponent.Transform2) Then
                     mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, ierror)
                     If ierror = 5 Then
                         'Redraw Mate
@@ -373,9 +373,9 @@ Partial Public Class frmAssemblyInterface
                 ' for the valve.
                 oAssDoc = oApp.ActivateDoc2(oAssDoc.GetTitle, True, ierror)
 
-                oComponent2A = oAssDoc.AddComponent4(strCoilFile, "", -1, -1, -1)
+                oCoilComp = oAssDoc.AddComponent4(strCoilFile, "", -1, -1, -1)
 
-                If Not GetPlaneAndAxis(oComponent2A, oAxis4, oCenter4, oAxis5, oCenter5) Then
+                If Not GetPlaneAndAxis(oCoilComp, oAxis4, oCenter4, oAxis5, oCenter5) Then
                     oApp.CloseDoc(strCoilFile)
                     Exit Function
                 End If
@@ -394,7 +394,7 @@ Partial Public Class frmAssemblyInterface
                 If Not oAxis5 Is Nothing And Not oAxis3 Is Nothing Then
                     boolstatus = oAxis5.Select4(False, vEntity)
                     boolstatus = oAxis3.Select4(True, vEntity)
-                    If IsAxisNormalToAxis(oAxis5, oComponent2A.Transform2, oAxis3, oComponent1.Transform2) Then
+                    If IsAxisNormalToAxis(oAxis5, oCoilComp.Transform2, oAxis3, oValveComp.Transform2) Then
                         mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, ierror)
                         If ierror = 5 Then
                             'Redraw the Mate
@@ -429,11 +429,11 @@ Partial Public Class frmAssemblyInterface
 
                 oAssDoc = oApp.ActivateDoc2(oAssDoc.GetTitle, True, ierror)
 
-                oComponent2 = oAssDoc.AddComponent4(strOverrideFile, "", -1, -1, -1)
+                oOverrideComp = oAssDoc.AddComponent4(strOverrideFile, "", -1, -1, -1)
 
                 ' The override's oAxis1 is mated to the center of the part below it, and oAxis6
                 ' sets its rotation.
-                If Not GetPlaneAndAxis(oComponent2, oAxis1, oSpotCenter, oAxis6, oCenter6) Then
+                If Not GetPlaneAndAxis(oOverrideComp, oAxis1, oSpotCenter, oAxis6, oCenter6) Then
                     oApp.CloseDoc(strOverrideFile)
                     Exit Function
                 End If
@@ -455,7 +455,7 @@ Partial Public Class frmAssemblyInterface
                     If Not oAxis6 Is Nothing And Not oAxis5 Is Nothing Then
                         boolstatus = oAxis6.Select4(False, vEntity)
                         boolstatus = oAxis5.Select4(True, vEntity)
-                        If IsAxisNormalToAxis(oAxis6, oComponent2.Transform2, oAxis5, oComponent2A.Transform2) Then
+                        If IsAxisNormalToAxis(oAxis6, oOverrideComp.Transform2, oAxis5, oCoilComp.Transform2) Then
                             mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, ierror)
                             If ierror = 5 Then
                                 'Redraw Mate
@@ -483,7 +483,7 @@ Partial Public Class frmAssemblyInterface
                     If Not oAxis6 Is Nothing And Not oAxis3 Is Nothing Then
                         boolstatus = oAxis6.Select4(False, vEntity)
                         boolstatus = oAxis3.Select4(True, vEntity)
-                        If IsAxisNormalToAxis(oAxis6, oComponent2.Transform2, oAxis3, oComponent1.Transform2) Then
+                        If IsAxisNormalToAxis(oAxis6, oOverrideComp.Transform2, oAxis3, oValveComp.Transform2) Then
                             mate2 = oAssDoc.AddMate3(swconst.swMateType_e.swMateCOINCIDENT, swconst.swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 0, 0, 0, 0, 0, False, ierror)
                             If ierror = 5 Then
                                 'Redraw Mate
@@ -512,9 +512,9 @@ Partial Public Class frmAssemblyInterface
             vEntity = Nothing
             oSkSegment = Nothing
             oCenter1 = Nothing
-            oComponent1 = Nothing
-            oComponent2A = Nothing
-            oComponent2 = Nothing
+            oValveComp = Nothing
+            oCoilComp = Nothing
+            oOverrideComp = Nothing
             oDocSpec = Nothing
             oAxis2 = Nothing
             oCenter2 = Nothing
