@@ -300,7 +300,7 @@ Partial Public Class frmAssemblyInterface
   ''' </summary>
   Public Function GetCavList(ByRef oCavList As CavCollect, ByRef oComp As Component2, Optional ByVal OnlyXDrills As Boolean = False) As Boolean
     Dim oCavityInfo As CavityInfo
-    Dim coll1 As Collection, oCavData As VESTReadCavityData960.Extensions.classes.CavityData
+    Dim oCavityColl As Collection, oCavData As VESTReadCavityData960.Extensions.classes.CavityData
     Dim oCavity As Feature
 
     Dim iIndex As Short
@@ -320,14 +320,14 @@ Partial Public Class frmAssemblyInterface
       ' the lists.
       If oModDoc.GetType = swDocumentTypes_e.swDocPART Then
 
-        coll1 = New Collection
+        oCavityColl = New Collection
         swLenUnit = oLayoutVariables.getMDToolsUnitOfMeasurement(oApp, oModDoc, True)
-        coll1 = oLayoutVariables.GetAllCavityCollection(oApp, oModDoc, False, CType(-1, swLengthUnit_e))
+        oCavityColl = oLayoutVariables.GetAllCavityCollection(oApp, oModDoc, False, CType(-1, swLengthUnit_e))
 
         ' Old entries are removed, walking back from the end, only when more than one cavity
         ' feature was read. With one or none, the existing entries stay and new ones are added
         ' after them.
-        If coll1.Count > 1 Then
+        If oCavityColl.Count > 1 Then
           For iCount = oCavList.Count To 1 Step -1
             oCavList.Remove(iCount)
           Next
@@ -336,7 +336,7 @@ Partial Public Class frmAssemblyInterface
         ' current-version cavity except slot, undercut and O-ring ones. It is filled even when the
         ' OnlyXDrills filter keeps a cavity out of oCavList.
         GUIDCavityColl = New Microsoft.VisualBasic.Collection
-        For Each oCavity In coll1
+        For Each oCavity In oCavityColl
           oCavData = New VESTReadCavityData960.Extensions.classes.CavityData(oApp, oCavity, oModDoc, swLenUnit)
           ' A cavity whose data cannot be prepared is skipped; an inactive one is skipped on the
           ' next line.
@@ -477,7 +477,7 @@ NextAction:
         End If
         oCavityInfo = Nothing
         oCavity = Nothing
-        coll1 = Nothing
+        oCavityColl = Nothing
         oModDoc = Nothing
         oCavData = Nothing
 
