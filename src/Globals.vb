@@ -142,9 +142,9 @@ Module Globals
 
     Public dManifoldMaterialProps(8) As Double
     ''' <summary>
-    ''' Parameter names of the attribute definition. PropNameCavityGUID holds the cavity GUID as a string and
-    ''' PropNameAssemblyOrder the assembly order as a double. SaveProperty, GetAttributeDef and GetPropertyValue
-    ''' must all use the same names.
+    ''' Parameter names of the attribute definition. PropNameCavityGUID holds the cavity GUID as a
+    ''' string and PropNameAssemblyOrder the assembly order as a double. SaveProperty, GetAttributeDef
+    ''' and GetPropertyValue must all use the same names.
     ''' </summary>
     Public Const PropNameCavityGUID As String = "CavityGUID"
     Public Const PropNameAssemblyOrder As String = "AssemblyOrder"
